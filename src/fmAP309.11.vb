@@ -1,0 +1,207 @@
+Partial Public Class fmAP309
+    Inherits System.Windows.Forms.Form
+
+    Private Sub cmdProdOutByMenuType_Click(sender As System.Object, e As System.EventArgs) Handles cmdProdOutByMenuType.Click
+        Dim vPrice1, vPrice2, vPrice3 As Object
+        Dim vSumAmt, vSumCnt, vTypeName, sLastTyp, vSumSumAmt As Object
+        Dim sDate2, iQty, iAmt, sPrice1, sTypeNo, sItemName As Object
+        Dim rb, rs2 As FitsRS
+        Dim sTime As String = ""
+        Dim sDate1 As String = ""
+        Dim sDate, eDate As Object, sCPrinter As Object
+        On Error GoTo MyErrHand  '有Error到MyErrHand做
+
+        sDate = (Me.txtDateB.Text)
+        eDate = (Me.txtDateE.Text)
+        ' A start date that is not a date raises an error here, before any printing starts.
+        sDate2 = CVDate(sDate)
+
+        Me.Cursor = Cursors.WaitCursor
+        DoEvents()
+
+        Dim vw As New frmVSPBlank
+
+        sCPrinter = GetSetting("AP7", "KP", "CPrinter", "")
+
+        If sCPrinter <> "" Then
+            If vw.IsPrinterInstalled(sCPrinter) Then
+                vw.vsp.Device = sCPrinter
+            End If
+        End If
+
+        ' This runs after the saved printer, so a printer typed on the form overrides the saved
+        ' one. A printer that is not installed is ignored.
+        If Me.txtPrinter.Text <> "" Then
+            sCPrinter = txtPrinter.Text
+            If vw.IsPrinterInstalled(sCPrinter) Then
+                vw.vsp.Device = sCPrinter
+            End If
+        End If
+
+        ' AP52套用
+        vw.fvHeader = _T("類別轉出統計表")
+        vw.fvProgID = App.EXEName & "_ProdInByMenuType"
+        vw.ResetPage(10)
+
+        Dim tunits, S1unit, S2unit
+        With vw.vsp
+            .MarginLeft = 500
+            .MarginRight = 500
+            .StartDoc()
+            ' # separates cells and ; ends a row in every table string below.
+            .TableSep = "#;"
+            '-- AP52套用
+            If .PageWidth > 5000 Then
+                '列印時每頁印2份
+                .Columns = 2
+                .FontSize = 11
+                .FontBold = True
+                .TextAlign = 0
+                .Paragraph = _T("    類別轉出統計表")
+
+                .Paragraph = _T("店名") & ": " & gStoreID
+
+                S2unit = _T("店名") & ": " & gStoreID
+                vw.AddFGLine((S2unit))
+                .Paragraph = _T("期間") & ": " & sDate & "-" & eDate
+                S2unit = _T("期間") & ": " & sDate & "-" & eDate
+                vw.AddFGLine((S2unit))
+
+                .FontSize = 10
+                .FontBold = False
+                ' There are four column widths, one for each header cell. The last three are
+                ' right-aligned.
+                tunits = "2500#>550#>570#>900;"
+                S1unit = _T("品  項#單價#數量#金額;")
+                vw.AddFGLine((S1unit))
+            Else
+                '列印時，只印一份
+                .FontSize = 10
+                .FontBold = True
+                .Paragraph = _T("類別轉出統計表")
+
+                'At .vsp, the $(ReportName) is odd long, need to separate into two lines
+                .Paragraph = _T("店名") & ": " & gStoreID
+                .Paragraph = _T("期間") & ": " & sDate
+                .Paragraph = "       - " & eDate
+                .FontSize = 9
+                .FontBold = False
+                .Columns = 1
+                '---- AP52套用------------------
+                tunits = "2000#>550#>550#>750;"
+                S1unit = "品  項#單價#數量#金額;"
+                vw.AddFGLine((S1unit))
+                .TextAlign = 7
+            End If
+
+            'Main query
+            vSumSumAmt = 0
+            bmADODB.vSQL = "select mi.TypeNo, mi.ItemNo, p.ItemName, Sum(p.outqty) as SumQty , sum(p.Price * p.outqty) as sumamt "
+            bmADODB.vSQL = vSQL & " From Prodrpt p Left Join MenuItem mi "
+            bmADODB.vSQL = vSQL & "   ON ( p.ItemName = mi.ItemName ) "
+            ' Both ends of the date range are inclusive.
+            bmADODB.vSQL = vSQL & " where p.ProdDate >= " & FitsDB.goFC.QuotDate(sDate)
+            bmADODB.vSQL = vSQL & "   AND p.ProdDate <= " & FitsDB.goFC.QuotDate(eDate)
+            ' The IS NULL test keeps items with no KPType, because a NULL compared with <> 'NI' is
+            ' not true and the row would drop out.
+            bmADODB.vSQL = vSQL & "   AND ( mi.KPType is NULL or mi.KPType <> 'NI' )"
+            ' This tests a MenuItem column, so sales rows with no matching MenuItem are excluded
+            ' even though the join is a left join.
+            bmADODB.vSQL = vSQL & "   AND mi.ItemType <> 'NI' "
+            bmADODB.vSQL = vSQL & " GROUP By mi.TypeNo, mi.ItemNo, p.ItemName"
+            bmADODB.vSQL = vSQL & " Order BY mi.TypeNo, mi.ItemNo, p.ItemName"
+
+            rb = FitsDB.goFC.Execute(vSQL)
+            Do While Not rb.EOF
+                sTypeNo = rb("TypeNo") & ""
+                ' Rows arrive sorted by TypeNo, so a change of TypeNo closes the previous
+                ' category. On the first row sLastTyp is still empty, so no subtotal is printed
+                ' yet.
+                If sTypeNo <> sLastTyp Then
+                    If sLastTyp <> "" Then
+                        S2unit = _T("類別") & ": " & vTypeName & _T("#合計#") & vSumCnt & "#" & FormatFS(vSumAmt, gAmtFmt)
+                        .AddTable(tunits, , S2unit)
+                        vw.AddFGLine((S2unit))
+                        .Paragraph = ""     'Space
+                    End If
+                    vSumCnt = 0
+                    vSumAmt = 0
+                    bmADODB.vSQL = "Select * FROM MENUTYPE"
+                    bmADODB.vSQL = vSQL & " WHERE TypeNo = " & ValFS(sTypeNo)
+                    rs2 = FitsDB.goFC.Execute(vSQL)
+                    ' A TypeNo missing from MENUTYPE is labelled (取消).
+                    If rs2.EOF Then
+                        vTypeName = _T("(取消)")
+                        vPrice1 = ""
+                        vPrice2 = ""
+                        vPrice3 = ""
+                    Else
+                        vTypeName = rs2("TypeName") & ""
+                        vPrice1 = rs2("Price1Cap") & ""
+                        vPrice2 = rs2("Price2Cap") & ""
+                        vPrice3 = rs2("Price3Cap") & ""
+                    End If
+                    S1unit = _T("品項名稱#單價#數量#金額;")
+                    .AddTable(tunits, , S1unit)
+                    vw.AddFGLine((S1unit))
+                    sLastTyp = sTypeNo
+                End If
+                sItemName = rb("ItemName") & ""
+                iQty = ValFS(rb("SumQty") & "")
+                bmADODB.vSQL = "Select * From MENUITEM WHERE ItemName = " & QuotStr(sItemName)
+                bmADODB.vSQL = vSQL & " AND TypeNo  = " & ValFS(sTypeNo)
+                rs2 = FitsDB.goFC.Execute(vSQL)
+                If Not rs2.EOF Then
+                    sPrice1 = rs2("Price1") & ""
+                    ' A price of 0.01 is shown as NA rather than as a real price.
+                    If sPrice1 = "0.01" Then sPrice1 = "NA"
+                Else
+                    sPrice1 = "NA"
+                End If
+                ' The amount uses the current MENUITEM Price1 times the summed quantity, not the
+                ' price stored in Prodrpt. For example, price 35 and quantity 4 give 140.
+                iAmt = ValFS(sPrice1) * iQty
+                vSumCnt = vSumCnt + iQty
+                vSumAmt = vSumAmt + iAmt
+                vSumSumAmt = vSumSumAmt + iAmt
+                S2unit = sItemName & "#"
+                S2unit = S2unit & sPrice1 & "#"
+                S2unit = S2unit & iQty & "#"
+                S2unit = S2unit & FormatFS(iAmt, gAmtFmt)
+                ' Zero-quantity items add nothing to the totals and get no printed line.
+                If iQty = 0 Then
+                Else
+                    .AddTable(tunits, S1unit, S2unit, , , True)
+                    vw.AddFGLine((S2unit))
+                End If
+                rb.MoveNext()
+            Loop
+
+            ' The last category never sees a TypeNo change, so its subtotal is printed after the
+            ' loop.
+            S2unit = _T("類別") & ": " & vTypeName & _T("#合計#") & vSumCnt & "#" & FormatFS(ValFS(vSumAmt), gAmtFmt)
+            vw.AddFGLine((S2unit))
+            .AddTable(tunits, , S2unit)
+            .Paragraph = ""
+            '*** Add 101.04.13:總計改到下面, 以免跟銷貨淨額混淆 ***
+            .Paragraph = _T(" [轉出金額合計:") & FormatFS(vSumSumAmt, gAmtFmt) & "] "
+            S2unit = " [轉出金額合計:" & FormatFS(vSumSumAmt, gAmtFmt) & "]"
+            vw.AddFGLine((S2unit))
+
+            .Columns = 1
+            .EndDoc()
+        End With
+
+        Me.Cursor = Cursors.Default
+        vw.ShowDialog()
+Ending:
+        On Error Resume Next
+        Exit Sub
+
+MyErrHand:
+        ErrorProc("cmdProdOutByMenuType_Click")
+        GoTo Ending
+        Resume Next
+    End Sub
+
+End Class
