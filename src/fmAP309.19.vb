@@ -121,7 +121,7 @@ Partial Public Class fmAP309
             vPrtTitle = _T("品名", "") : vColFmt = "<1350"
             rDate = BDate
             Do While rDate <= EDate
-                vPrtTitle = vPrtTitle & "#" & Day(rDate)
+                vPrtTitle = vPrtTitle & "#" & DateAndTime.Day(rDate)
                 vColFmt = vColFmt & "#^420"
                 rDate = DateAdd(DateInterval.Day, 1, rDate)
             Loop

@@ -70,7 +70,7 @@ Partial Public Class fmAP309
         vCurrDate = vBQuotDate
         j = 1
         Do While vCurrDate <= vEQuotDate
-            fglist.Item(0, j) = Day(vCurrDate)
+            fglist.Item(0, j) = DateAndTime.Day(vCurrDate)
             ' The header shows only the day of the month, so ColData keeps the full date. Each day
             ' query uses that date, which keeps periods that cross a month boundary correct.
             fglist.ColData(j) = vCurrDate

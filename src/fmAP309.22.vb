@@ -35,7 +35,7 @@ Partial Public Class fmAP309
         DateB = DateFr
         vK = 1
         While (DateB <= DateE)
-            fglist.Item(0, vK) = Day(DateB)
+            fglist.Item(0, vK) = DateAndTime.Day(DateB)
             ' The query loop reads each column's date back from here, so the columns must stay in
             ' date order.
             fglist.ColData(vK) = DateB
