@@ -11,7 +11,8 @@ Module modMain
     ''' <summary>Reads AP309.ini beside the program, opens goFC and sets the globals.</summary>
     Public Sub InitProgram()
         Dim cfg As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
-        Dim iniFile = Path.Combine(App.Path, "AP309.ini")
+        Dim here = Path.GetDirectoryName(GetType(modMain).Assembly.Location)
+        Dim iniFile = Path.Combine(here, "AP309.ini")
         If File.Exists(iniFile) Then
             For Each line In File.ReadAllLines(iniFile)
                 Dim eq = line.IndexOf("="c)
@@ -23,8 +24,8 @@ Module modMain
         gUserID = setting("UserID", "")
         gCalendar = setting("Calendar", gCalendar)
         gAmtFmt = setting("AmtFmt", gAmtFmt)
-        gLOGFile = Path.Combine(App.Path, setting("LogFile", "AP309.log"))
-        gERRFile = Path.Combine(App.Path, setting("ErrFile", "AP309.err"))
+        gLOGFile = Path.Combine(here, setting("LogFile", "AP309.log"))
+        gERRFile = Path.Combine(here, setting("ErrFile", "AP309.err"))
         gOPDate = FormatFS(Today, gCalendar)
         goFC = New FitsConnection(setting("Host", "127.0.0.1"), setting("Port", "5432"), setting("Database", "ap309"),
                                   setting("User", "ap309"), setting("Password", "ap309"))
