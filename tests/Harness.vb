@@ -89,12 +89,17 @@ Public Module Harness
     End Function
 
     ''' <summary>
-    ''' Clicks the button (on its tab) and returns each modal window it opened; onShown may act on
-    ''' one (and return True when it closed it); the others are closed.
+    ''' Clicks the button (on the tab that holds it, also through a panel) and returns each modal
+    ''' window it opened; onShown may act on one (and return True when it closed it); the others
+    ''' are closed.
     ''' </summary>
     Public Function Click(ByVal btn As Button, Optional ByVal onShown As Func(Of Form, Boolean) = Nothing) As List(Of Shown)
         Return OnUI(Function() Watch(Sub()
-                                         Dim page = TryCast(btn.Parent, TabPage)
+                                         Dim c As Control = btn.Parent
+                                         While c IsNot Nothing AndAlso Not TypeOf c Is TabPage
+                                             c = c.Parent
+                                         End While
+                                         Dim page = TryCast(c, TabPage)
                                          If page IsNot Nothing Then CType(page.Parent, TabControl).SelectedTab = page
                                          btn.PerformClick()
                                      End Sub, onShown))
