@@ -271,7 +271,7 @@ EEEE: '錯誤處理
                 ' A blank row separates items but is not added after the last item.
                 If rs.EOF = False Then
                     .AddTable(vDetailFormat, "", "###;", "", "", True)
-                    frm.AddFGLine(vTmp)
+                    frm.AddFGLine("###;")
                 End If
             Loop
             ' Columns is reset to 1 before the document ends.
