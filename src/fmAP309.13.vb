@@ -85,7 +85,7 @@ Partial Public Class fmAP309
                 .FontSize = 11
                 .FontBold = True
                 .TextAlign = VSPrinter8Lib.TextAlignSettings.taLeftTop
-                .Paragraph = bmBase._T("部門不良統計表")
+                .Paragraph = bmBase._T("類別不良統計表")
                 .Paragraph = bmBase._T("店名") & ": " & gStoreID '增加列印店號店名
                 strsum = (bmBase._T("店名") & ": " & gStoreID)
                 frm.AddFGLine(strsum)
