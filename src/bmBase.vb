@@ -22,13 +22,13 @@ Public Module bmBase
 
     ''' <summary>
     ''' A number formatted with a layout holding 0 or #, else a date or time, given as a value or as
-    ''' text, with a .NET layout or a VB6 one (YYYY, DD).
+    ''' text, with a .NET layout or a VB6 one (YYYY, DD; hh is the hour of the day, 0-23, as in VB6).
     ''' </summary>
     Public Function FormatFS(ByVal pvValue As Object, ByVal psLayout As String) As String
         If pvValue Is Nothing OrElse IsDBNull(pvValue) Then Return ""
         If psLayout.IndexOfAny("0#".ToCharArray()) >= 0 Then Return ValFS(pvValue).ToString(psLayout, CultureInfo.InvariantCulture)
         If Not TypeOf pvValue Is Date AndAlso CStr(pvValue).Trim() = "" Then Return ""
-        Return CVDate(pvValue).ToString(psLayout.Replace("Y", "y").Replace("D", "d"), CultureInfo.InvariantCulture)
+        Return CVDate(pvValue).ToString(psLayout.Replace("Y", "y").Replace("D", "d").Replace("h", "H"), CultureInfo.InvariantCulture)
     End Function
 
     ''' <summary>The number in a value or text (thousands commas allowed); 0 for empty or null.</summary>
