@@ -365,7 +365,7 @@ ErrHand:
         sPrinter = GetSetting("BK3", "KP", "CPrinter", "")
         If fFrm.IsPrinterInstalled(sPrinter) = False Then
             sErr = "帳單印表機未安裝:" & sPrinter
-            MsgBox(bmBase.vMsg, vbInformation)
+            MsgBox(sErr, vbInformation)
         Else
             fFrm.vsp.Device = sPrinter
         End If
