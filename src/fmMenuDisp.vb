@@ -22,6 +22,8 @@ Public Class fmMenuDisp
         fgList.Rows = 1
         FGLoad(fgList, "SELECT TypeNo, ItemNo, ItemName, Price1 FROM MENUITEM ORDER BY TypeNo, ItemNo")
         fgList.AutoSize(0, fgList.Cols - 1)
+        ' Mono keeps the last answer of this shared window: closed unconfirmed, it would still be OK.
+        DialogResult = DialogResult.None
         Return ShowDialog() = DialogResult.OK
     End Function
 End Class
