@@ -116,6 +116,13 @@ Partial Public Class fmAP309
                 vB1.AddFGLine(vStr)
                 vRs.MoveNext()
             End While
+            ' The last member's subtotal, as no later change of ID prints it.
+            If vTmpUserID <> "_XX_" Then
+                vStr = "" & _T("#合計#", "")
+                vStr &= FormatFS(vTotUserAmt, gAmtFmt) & ";"
+                .AddTable(vB1Width, vB1Title, vStr, Color.Yellow, "", True)
+                vB1.AddFGLine(vStr)
+            End If
 
             vStr = _T("合計", "") & ":#"
             vStr &= "" & "#"
