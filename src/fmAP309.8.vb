@@ -274,7 +274,7 @@ EndSub:
                     obj.AddFGLine(vHeader)
 
                     Do While oRes.EOF = False
-                        vOrderTime = bmBase.FormatFS(oRes.FIELDS("ordertime") & "", "HH:mm")
+                        vOrderTime = bmBase.FormatFS(oRes.FIELDS("ordertime") & "", "hh:mm")
                         vItemName = oRes.FIELDS("ItemName") & ""
                         vQty = bmBase.ValFS(oRes.FIELDS("Qty") & "")
                         vOrderUserID = oRes.FIELDS("OrderUserID") & ""
