@@ -49,9 +49,11 @@ Public Module bmBase
 
     ''' <summary>
     ''' A date typed in the calendar layout back to a Date: a year of up to three digits is a
-    ''' Republic-of-China year (105/3/8 is 2016-03-08); other text is read as Gregorian.
+    ''' Republic-of-China year (105/3/8 is 2016-03-08); other text is read as Gregorian. An unset
+    ''' value (Nothing) is the empty date, as CDate(Nothing) gives.
     ''' </summary>
     Public Function CVDate(ByVal pvDate As Object) As Date
+        If pvDate Is Nothing Then Return Nothing
         If TypeOf pvDate Is Date Then Return CDate(pvDate)
         Dim s = CStr(pvDate).Trim()
         Dim m = Regex.Match(s, "^(\d{1,3})[/.-](\d{1,2})[/.-](\d{1,2})$")
