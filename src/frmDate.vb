@@ -21,6 +21,8 @@ Public Class frmDate
     Public Function PickDate(ByVal psDate As String, ByVal psTitle As String) As Boolean
         calDate.SetDate(If(psDate = "", Today, CVDate(psDate)))
         Text = psTitle
+        ' Mono's ShowDialog keeps the last result: closing the window after an earlier pick gave OK.
+        DialogResult = DialogResult.None
         If ShowDialog() <> DialogResult.OK Then Return False
         DatePicked = FormatFS(calDate.SelectionStart, gCalendar)
         Return True
