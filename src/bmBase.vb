@@ -13,7 +13,6 @@ Public Module bmBase
     Public gOPDate As String = ""
     Public gLOGFile As String = ""
     Public gERRFile As String = ""
-    Public vMsg As String = ""
 
     ''' <summary>The text to show; no translation table ships, so it is the text as given.</summary>
     Public Function _T(ByVal psText As String, ParamArray pvArgs() As Object) As String
