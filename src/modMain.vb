@@ -27,7 +27,7 @@ Module modMain
         gLOGFile = Path.Combine(here, setting("LogFile", "AP309.log"))
         gERRFile = Path.Combine(here, setting("ErrFile", "AP309.err"))
         gOPDate = FormatFS(Today, gCalendar)
-        goFC = New FitsConnection(setting("Host", "127.0.0.1"), setting("Port", "5432"), setting("Database", "ap309"),
+        goFC = New FitsConnection(setting("Host", "localhost"), setting("Port", "5432"), setting("Database", "ap309"),
                                   setting("User", "ap309"), setting("Password", "ap309"))
     End Sub
 End Module

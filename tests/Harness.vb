@@ -66,7 +66,7 @@ Public Module Harness
                      modMain.InitProgram()
                      ' AP309_TEST_DB points the tests at a database of their own.
                      Dim db = Environment.GetEnvironmentVariable("AP309_TEST_DB")
-                     If db <> "" Then goFC = New FitsConnection("127.0.0.1", "5432", db, "ap309", "ap309")
+                     If db <> "" Then goFC = New FitsConnection("localhost", "5432", db, "ap309", "ap309")
                      SaveSetting("AP7", "KP", "CPrinter", "PDF")
                  End If
                  goFC.Execute(File.ReadAllText(Path.Combine(Here, "AP309.sql")))
