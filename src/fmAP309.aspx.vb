@@ -274,6 +274,7 @@ LOOP_Next:
                     vSQL = "Select Sum(Qty) as SumQty, Sum(Amt) as SumAmt "
                     vSQL = vSQL & " From OrderI "
                     vSQL = vSQL & " Where ItemName = " & QuotStr(vItemName)
+                    vSQL = vSQL & "   AND TypeNo not in ( " & vList & ") "
                     vSQL = vSQL & "   AND PriceType = " & QuotStr(vPriceType)
                     vSQL = vSQL & "   AND PriceCap = " & QuotStr(vPriceCap)
                     vSQL = vSQL & "   AND OrderDate >= " & goFC.QuotDate(StartDate)

@@ -43,7 +43,8 @@ Public Class Pag1Tests
 
     <Fact>
     Public Sub TypeOrder2ListsTheSelectedCategoryThenTheRest()
-        Dim f = Start()
+        ' 紅茶 at price 2 sold in printed 主餐 too: the 已刪除(NA) section counts only 飲料's 3 / 105.
+        Dim f = Start("INSERT INTO ORDERI (OrderDate, TypeNo, ItemName, PriceType, PriceCap, Qty, Amt) VALUES ('2024-03-16', 1, '紅茶', '2', '', 1, 35)")
         OnUI(Sub()
                  f.chkPrintSelect.Checked = True
                  f.fgType.IsSelected(1) = True
@@ -51,9 +52,9 @@ Public Class Pag1Tests
         Dim hd = "項#單品名稱#數量#金額"
         ' No filter but the dates: the NI, negative and zero-price rows count too.
         Assert.Equal({"類別銷售盤點表", "店別: 001", "期間: 2024/03/01-2024/03/31",
-                      "類別: 主餐(編號1)", hd, "1#牛排#4#600", "1#牛排-特價#1#250", "2#雞排#1#50", "X#漢堡#1#100", "#合計#7#1,000", "",
+                      "類別: 主餐(編號1)", hd, "1#牛排#4#600", "1#牛排-特價#1#250", "2#雞排#1#50", "X#漢堡#1#100", "X#紅茶#1#35", "#合計#8#1,035", "",
                       "類別: 已刪除(NA)", hd, "1#紅茶#2#30", "1#紅茶#3#105", "X#炒麵#1#80", "#合計#6#215", "",
-                      "*(項次欄若是X,表示那個項目已經被刪除掉, 不存在現有MENU中了)*", "", " [銷售金額合計:1,215] "},
+                      "*(項次欄若是X,表示那個項目已經被刪除掉, 不存在現有MENU中了)*", "", " [銷售金額合計:1,250] "},
                      Lines(Click(f.cmdTypeOrder2)))
         OnUI(Sub() f.Close())
     End Sub
