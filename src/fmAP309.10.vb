@@ -100,7 +100,7 @@ Partial Public Class fmAP309
             bmADODB.vSQL = bmADODB.vSQL & " where p.ProdDate >= " & FitsDB.goFC.QuotDate(vDateB)
             bmADODB.vSQL = bmADODB.vSQL & "   AND p.ProdDate <= " & FitsDB.goFC.QuotDate(vDateE)
             bmADODB.vSQL = bmADODB.vSQL & "   AND ( mi.KPType is NULL or mi.KPType <> 'NI' )"
-            bmADODB.vSQL = bmADODB.vSQL & "   AND mi.ItemType <> 'NI' "
+            bmADODB.vSQL = bmADODB.vSQL & "   AND ( mi.ItemType is NULL or mi.ItemType <> 'NI' )"
             bmADODB.vSQL = bmADODB.vSQL & " GROUP By mi.TypeNo, mi.ItemNo, p.ItemName"
             bmADODB.vSQL = bmADODB.vSQL & " Order BY mi.TypeNo, mi.ItemNo, p.ItemName"
 

@@ -105,9 +105,8 @@ Partial Public Class fmAP309
             ' The IS NULL test keeps items with no KPType, because a NULL compared with <> 'NI' is
             ' not true and the row would drop out.
             bmADODB.vSQL = vSQL & "   AND ( mi.KPType is NULL or mi.KPType <> 'NI' )"
-            ' This tests a MenuItem column, so sales rows with no matching MenuItem are excluded
-            ' even though the join is a left join.
-            bmADODB.vSQL = vSQL & "   AND mi.ItemType <> 'NI' "
+            ' Likewise for ItemType, so sales rows with no matching MenuItem are kept.
+            bmADODB.vSQL = vSQL & "   AND ( mi.ItemType is NULL or mi.ItemType <> 'NI' )"
             bmADODB.vSQL = vSQL & " GROUP By mi.TypeNo, mi.ItemNo, p.ItemName"
             bmADODB.vSQL = vSQL & " Order BY mi.TypeNo, mi.ItemNo, p.ItemName"
 

@@ -155,7 +155,7 @@ Partial Public Class fmAP309
             vSQL = vSQL & "   AND p.ProdDate <= " & goFC.QuotDate(VDateE)
             ' Items with no kitchen type are kept; only KPType 'NI' is excluded.
             vSQL = vSQL & "   AND ( mi.KPType is NULL or mi.KPType <> 'NI' )"
-            vSQL = vSQL & "   AND mi.ItemType <> 'NI' "
+            vSQL = vSQL & "   AND ( mi.ItemType is NULL or mi.ItemType <> 'NI' )"
             vSQL = vSQL & " GROUP By mi.TypeNo, mi.ItemNo, p.ItemName"
             vSQL = vSQL & " Order BY mi.TypeNo, mi.ItemNo, p.ItemName"
 
@@ -405,7 +405,7 @@ ErrHandler:
             vSQL = vSQL & " where p.ProdDate >= " & goFC.QuotDate(vDateB)
             vSQL = vSQL & "   AND p.ProdDate <= " & goFC.QuotDate(VDateE)
             vSQL = vSQL & "   AND ( mi.KPType is NULL or mi.KPType <> 'NI' )"
-            vSQL = vSQL & "   AND mi.ItemType <> 'NI' "
+            vSQL = vSQL & "   AND ( mi.ItemType is NULL or mi.ItemType <> 'NI' )"
             vSQL = vSQL & " GROUP By mi.kptype "
             vSQL = vSQL & " Order BY mi.kptype "
 

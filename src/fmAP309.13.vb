@@ -124,8 +124,8 @@ Partial Public Class fmAP309
             End If
             AmtT2 = 0
 
-            ' Only rows with pricetype '4' are counted. Rows with no matching MenuItem drop out,
-            ' because mi.ItemType <> 'NI' is not true when the joined row is NULL.
+            ' Only rows with pricetype '4' are counted. Rows with no matching MenuItem are kept,
+            ' as are items with no ItemType.
             vSQL = "select mi.TypeNo, mi.ItemNo, p.ItemName, Sum(p.qty) as SumQty  "
             vSQL = vSQL & " From Prodi p Left Join MenuItem mi "
             vSQL = vSQL & "   ON ( p.ItemName = mi.ItemName ) "
@@ -135,7 +135,7 @@ Partial Public Class fmAP309
             vSQL = vSQL & "   AND opDate <= " & goFC.QuotDate(sEtatetime)
             vSQL = vSQL & "   AND ( mi.KPType is NULL or mi.KPType <> 'NI' )"
             vSQL = vSQL & "   AND p.pricetype = '4' "
-            vSQL = vSQL & "   AND mi.ItemType <> 'NI' "
+            vSQL = vSQL & "   AND ( mi.ItemType is NULL or mi.ItemType <> 'NI' )"
             vSQL = vSQL & " GROUP By mi.TypeNo, mi.ItemNo, p.ItemName"
             vSQL = vSQL & " Order BY mi.TypeNo, mi.ItemNo, p.ItemName"
             rs = goFC.Execute(vSQL)
@@ -342,7 +342,7 @@ ErrHand:
             vSQL = vSQL & " where p.OPDate >= " & goFC.QuotDate(sSatetime)
             vSQL = vSQL & "   AND p.OPDate <= " & goFC.QuotDate(sEtatetime)
             vSQL = vSQL & "   AND ( mi.KPType is NULL or mi.KPType <> 'NI' )"
-            vSQL = vSQL & "   AND mi.ItemType <> 'NI' "
+            vSQL = vSQL & "   AND ( mi.ItemType is NULL or mi.ItemType <> 'NI' )"
             vSQL = vSQL & "   AND p.pricetype = '4'  "
             ' The grouping is by KPType alone, so all matched items with a NULL KPType fall into
             ' one row.

@@ -121,9 +121,8 @@ Partial Public Class fmAP309
         Exit Sub
 ErrorHandler:
         Call ErrorProc("cmdDelMarkList_Click")
-        ' Resume Next continues with the statement after the one that failed, so the dialog can
-        ' still open after an error.
-        Resume Next
+        ' The report ends at its first error; it is not shown.
+        Exit Sub
     End Sub
 
     Private Sub cmdPrintFree_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrintFree.Click
@@ -257,7 +256,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         Call ErrorProc("cmdPrintFree_Click")
-        Resume Next
+        Exit Sub
     End Sub
 
 End Class

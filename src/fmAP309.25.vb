@@ -90,8 +90,7 @@ Partial Public Class fmAP309
                 vPName = vITemName
                 ' vNoPriceDiscount is passed ByRef and GetItemPrice can exit before assigning it,
                 ' so it is blanked on failure to stop the previous row's original price from
-                ' carrying over. Price types starting with T match no Case in GetItemPrice, so
-                ' those rows always get a blank original price.
+                ' carrying over. Price types starting with T are priced as those with D.
                 If GetItemPrice(vITemName, vTypeNo, vPriceType, vPriceCap, vNoPriceDiscount) = False Then vNoPriceDiscount = ""
                 ' Rows arrive ordered by date then check number, so lines of one check are
                 ' adjacent; the check amount is added to the total only on its first line, and
@@ -188,13 +187,13 @@ ErrHandler2:
         pvPrice2 = ValFS(rs!price2 & "")
         pvPrice3 = ValFS(rs!price3 & "")
         Select Case pvPriceType
-            Case "1", "D1"
+            Case "1", "D1", "T1"
                 pvItemPrice = vP1
-            Case "2", "D2"
+            Case "2", "D2", "T2"
                 pvItemPrice = pvPrice2
-            Case "3", "D3"
+            Case "3", "D3", "T3"
                 pvItemPrice = pvPrice3
-            Case "D" '折價
+            Case "D", "T" '折價
                 vSQL = "Select * from menutype where typeno = " & QuotStr(pvTypeNo)
                 rs = FitsDB.goFC.Execute(vSQL)
                 If rs.EOF Then Exit Function

@@ -142,12 +142,11 @@ Partial Public Class fmAP309
         Cursor = Cursors.Default
         obj.ShowDialog()
 
-        ' The error handler resumes at the next statement, so one failure does not stop the
-        ' report; EndSub always restores the cursor.
+        ' An error ends the report at EndSub, which always restores the cursor.
         GoTo EndSub
 ErrorHandler:
         bmBase.ErrorProc("cmdItemReturn_2Col_Click")
-        Resume Next
+        Resume EndSub
 EndSub:
         On Error Resume Next
         Cursor = Cursors.Default
@@ -307,7 +306,7 @@ EndSub:
         GoTo EndSub
 ErrorHandler:
         bmBase.ErrorProc("cmdItemReturn3_Click")
-        Resume Next
+        Resume EndSub
 EndSub:
         On Error Resume Next
         Enabled = True

@@ -114,6 +114,16 @@ Public Class FreeTests
     End Sub
 
     <Fact>
+    Public Sub AnEndDateThatIsNoDateShowsTheErrorAndNoReport()
+        Seed()
+        Dim f = StartWindow("2024/03/01", "abc")
+        For Each b In {f.cmdDelMarkList, f.cmdPrintFree, f.cmdItemReturn_2Col}
+            Assert.StartsWith(b.Name & "_Click:", Assert.Single(Click(b)).Rows(0))
+        Next
+        OnUI(Sub() f.Close())
+    End Sub
+
+    <Fact>
     Public Sub PrintFree1ListsOnlyThePickedItems()
         ' 牛排 (row 1) and 綠茶 (row 3) picked in the menu; the bill amount comes from OCHECK.
         Dim r = Report(Function(f) f.cmdPrintFree1,

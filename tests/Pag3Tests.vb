@@ -36,9 +36,9 @@ Public Class Pag3Tests
         Dim f = StartWindow("2024/03/01", "2024/03/31")
         Dim p = Preview(Click(f.cmdItemDiscountCheck))
         Assert.Equal(gStoreID & "-單品折扣分析表", p.Rows(1))
-        ' A T price type has no list price, so its discount is minus the price charged.
+        ' A T price type takes its list price as D does.
         Assert.Equal({"2024/03/02#A001#820#2#牛排-員工價#300#250#2#100", "2024/03/02#A001###牛排-大份折扣#350#320#1#30",
-                      "2024/03/03#A002#500#1#牛排-招待##200#1#-200", "#合計#1320####小計#4#-70", ""},
+                      "2024/03/03#A002#500#1#牛排-招待#300#200#1#100", "#合計#1320####小計#4#230", ""},
                      Body(p, " 日期#帳單號#消費額#客數# 品項名稱-價別#原價#單價#數量#折價"))
         OnUI(Sub() f.Close())
     End Sub
