@@ -210,7 +210,7 @@ Partial Public Class fmAP309
                 .Paragraph = ""
                 .Paragraph = " [" & bmBase._T("銷售金額合計", "") & ":" & FormatFS(vSumAllAmt, gAmtFmt) & "] "
                 .Paragraph = bmBase._T(" -(不含預收/抵扣及支出項)- ", "")
-                vTmp = " [" & bmBase._T("銷售金額合計", "") & ":" & FormatFS(vSumAllAmt, gAmtFmt) & "] " & "-(" & bmBase._T("預收/抵扣及支出項", "") & ")"
+                vTmp = " [" & bmBase._T("銷售金額合計", "") & ":" & FormatFS(vSumAllAmt, gAmtFmt) & "] " & "-(" & bmBase._T("不含預收/抵扣及支出項", "") & ")"
                 aFrm.AddFGLine(vTmp)
                 ' Columns is set back to 1 before EndDoc.
                 .Columns = 1
@@ -222,6 +222,7 @@ Partial Public Class fmAP309
 
 ErrorExit:
         On Error Resume Next
+        Me.Cursor = Cursors.Default
         Exit Sub
 ErrHandler:
         bmBase.ErrorProc("cmdTypeRpt_2Col_Click")

@@ -214,6 +214,7 @@ Partial Public Class fmAP309
 Exit_Renamed:
         On Error Resume Next
         Me.Cursor = Cursors.Default
+        frm.Dispose()
         Exit Sub
 
 Err_Renamed:

@@ -40,7 +40,7 @@ Partial Public Class fmAP309
 
         ' AP52套用
         vw.fvHeader = _T("類別轉出統計表")
-        vw.fvProgID = App.EXEName & "_ProdInByMenuType"
+        vw.fvProgID = App.EXEName & "_ProdOutByMenuType"
         vw.ResetPage(10)
 
         Dim tunits, S1unit, S2unit
@@ -195,6 +195,7 @@ Partial Public Class fmAP309
         vw.ShowDialog()
 Ending:
         On Error Resume Next
+        Me.Cursor = Cursors.Default
         Exit Sub
 
 MyErrHand:

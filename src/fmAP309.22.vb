@@ -63,7 +63,7 @@ Partial Public Class fmAP309
             Next
             .TextAlign = CType(7, VSPrinter8Lib.TextAlignSettings) : .StartDoc()
             ' With no product selected, the report dialog is never shown.
-            If Not fmMenuDisp.SelectItem Then GoTo NextStep
+            If Not fmMenuDisp.SelectItem Then .EndDoc() : GoTo NextStep
             vOtem = ""
             For vrow = 1 To fmMenuDisp.fgList.Rows - 1
                 If fmMenuDisp.fgList.IsSelected(vrow) = False Then Continue For
@@ -145,7 +145,7 @@ Partial Public Class fmAP309
         End With
         blo.ShowDialog()
 NextStep:
-        On Error Resume Next : Exit Sub
+        On Error Resume Next : blo.Dispose() : Exit Sub
 ErrorHandler:
         ErrorProc("cmdItemTimeRpt_Click")
         GoTo NextStep : Resume Next

@@ -343,6 +343,7 @@ NextRec:
 
 ErrHandler:
         On Error Resume Next
+        Me.Cursor = Cursors.Default
         Exit Sub
 ErrHandler2:
         ErrorProc("fmBK0309_cmdItemMenuTypeCheck_Click")

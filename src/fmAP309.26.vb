@@ -481,6 +481,7 @@ ErrHand:
         fFrm.ShowDialog()
 ExitSub:
         On Error Resume Next
+        Me.Cursor = Cursors.Default
         Exit Sub
 ErrHand:
         Call bmBase.ErrorProc("fmBK0309_cmdGroupByRemark_Click")

@@ -192,6 +192,7 @@ Partial Public Class fmAP309
 ExitSub:
         On Error Resume Next
         Me.Cursor = Cursors.Default
+        vPage.Dispose()
         Exit Sub
 
 ErrHand:

@@ -109,6 +109,7 @@ Partial Public Class fmAP309
                 vSQL = vSQL & " And Price > 0 And Amt = 0  "
                 vSQL = vSQL & " And Remark = " & bmBase.QuotStr(hCtrl, False)
                 vSQL = vSQL & " Group by OrderDate , ItemName , PriceCap"
+                vSQL = vSQL & " Order by OrderDate , ItemName , PriceCap"
                 rs2 = goFC.Execute(vSQL, 0)
 
                 ' When there are no detail rows, only the category totals line is printed and no
@@ -185,6 +186,7 @@ Partial Public Class fmAP309
 Validate:
         On Error Resume Next
         Me.Cursor = System.Windows.Forms.Cursors.Default
+        frmV.Dispose()
 
         Exit Sub
 Err:
@@ -297,6 +299,7 @@ Err:
 Validate:
         On Error Resume Next
         Me.Cursor = System.Windows.Forms.Cursors.Default
+        frmV.Dispose()
         Exit Sub
 Err:
         ErrorProc("cmdKPortFree_Click")

@@ -129,7 +129,7 @@ Partial Public Class fmAP309
 
                 vY = vItemName & "#"
                 vY = vY & vQty & "#"
-                vY = vY & vAmt & "#;"
+                vY = vY & vAmt & ";"
 
                 .AddTable(vWidth, vHeader, vY, "", "", True)
                 obj.AddFGLine(vY)

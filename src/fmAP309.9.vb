@@ -189,9 +189,11 @@ Partial Public Class fmAP309
                 rs.MoveNext()
             Loop
             ' The last category has no following break, so its subtotal is written after the loop.
-            tmpStr = _T("類別", "") & ": " & TypeName & _T("#合計#", "") & tmpDateC & "#" & FormatFS(ValFS(tmpDateB), gAmtFmt)
-            frmVSPBlank1.AddFGLine(tmpStr)
-            .AddTable(tmpInt, "", tmpStr)
+            If tmpTypeNo <> "" Then
+                tmpStr = _T("類別", "") & ": " & TypeName & _T("#合計#", "") & tmpDateC & "#" & FormatFS(ValFS(tmpDateB), gAmtFmt)
+                frmVSPBlank1.AddFGLine(tmpStr)
+                .AddTable(tmpInt, "", tmpStr)
+            End If
             .Paragraph = ""
             .Paragraph = _T(" [試吃金額合計:", "") & FormatFS(tmpDateS, gAmtFmt) & "] "
             tmpStr = _T(" [試吃金額合計:", "") & FormatFS(tmpDateS, gAmtFmt) & "]"
@@ -208,6 +210,7 @@ Partial Public Class fmAP309
 ExitSub:
         On Error Resume Next
         Cursor = System.Windows.Forms.Cursors.Default
+        frmVSPBlank1.Dispose()
         Exit Sub
 ErrHandler:
         ErrorProc("cmdFreeTypeByMenuType_Click")

@@ -353,6 +353,8 @@ NextRec1:
         VP.ShowDialog()
 ExitProc:
         On Error Resume Next
+        Me.Cursor = Cursors.Default
+        VP.Dispose()
         Exit Sub
 ErrProc:
         ErrorProc("cmdTypeOrder2_Click")
