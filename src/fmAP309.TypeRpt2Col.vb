@@ -9,33 +9,33 @@ Partial Public Class fmAP309
         Dim vRs, vRsTmp As FitsRS
         Dim vSumAllAmt As Object
         Dim vSumAmt, vSumQty As Decimal
-        Dim vGNo As String
+        Dim vPrinter As String
         Dim vTmp As Object
 
         Dim plcHDR, plcDET As Object
-        Dim vQuot, vDQuot, vDate1 As Object
+        Dim vDateE, vDQuot, vDateB As Object
         '====== Coding=Here ================================
-        vDate1 = txtDateB.Text : vQuot = txtDateE.Text
-        vDQuot = bmBase.CVDate(vDate1)
+        vDateB = txtDateB.Text : vDateE = txtDateE.Text
+        vDQuot = bmBase.CVDate(vDateB)
         Me.Cursor = Cursors.WaitCursor : bmBase.DoEvents()
         Dim aFrm As frmVSPBlank = New frmVSPBlank
-        vGNo = GetSetting("AP7", "KP", "CPrinter", "")
-        If vGNo <> "" Then
-            If aFrm.IsPrinterInstalled(vGNo) Then
-                aFrm.vsp.Device = vGNo
+        vPrinter = GetSetting("AP7", "KP", "CPrinter", "")
+        If vPrinter <> "" Then
+            If aFrm.IsPrinterInstalled(vPrinter) Then
+                aFrm.vsp.Device = vPrinter
             End If
         End If
         ' A printer typed on the form overrides the saved one. Either is applied only if
         ' installed, otherwise the preview keeps its default device.
         If txtPrinter.Text <> "" Then
-            vGNo = txtPrinter.Text
-            If aFrm.IsPrinterInstalled(vGNo) Then
-                aFrm.vsp.Device = vGNo
+            vPrinter = txtPrinter.Text
+            If aFrm.IsPrinterInstalled(vPrinter) Then
+                aFrm.vsp.Device = vPrinter
             End If
         End If
 
         With aFrm
-            .fvHeader = bmBase._T("2欄式銷售統計表", "") & bmBase.FormatFS(vDate1, "yyyyMMdd") & "-" & bmBase.FormatFS(vQuot, "yyyyMMdd") & "_" & gStoreID
+            .fvHeader = bmBase._T("2欄式銷售統計表", "") & bmBase.FormatFS(vDateB, "yyyyMMdd") & "-" & bmBase.FormatFS(vDateE, "yyyyMMdd") & "_" & gStoreID
             aFrm.fvProgID = App.EXEName & "_2Col"
             .ResetPage(10, "")
             With .vsp
@@ -57,8 +57,8 @@ Partial Public Class fmAP309
                     ' text.
                     aFrm.AddFGLine(vTmp)
 
-                    .Paragraph = _T("期間", "") & ": " & vDate1 & "-" & vQuot
-                    vTmp = _T("期間", "") & ": " & vDate1 & "-" & vQuot
+                    .Paragraph = _T("期間", "") & ": " & vDateB & "-" & vDateE
+                    vTmp = _T("期間", "") & ": " & vDateB & "-" & vDateE
                     aFrm.AddFGLine(vTmp)
 
                     .FontSize = 10
@@ -73,9 +73,9 @@ Partial Public Class fmAP309
                     aFrm.AddFGLine(bmBase._T("2欄式銷售統計表", ""))
                     .Paragraph = _T("店名", "") & ": " & gStoreID
                     aFrm.AddFGLine(_T("店名", "") & ": " & gStoreID)
-                    .Paragraph = _T("期間", "") & ": " & vDate1
-                    .Paragraph = "       - " & vQuot
-                    aFrm.AddFGLine(_T("期間", "") & ": " & vDate1 & " - " & vQuot)
+                    .Paragraph = _T("期間", "") & ": " & vDateB
+                    .Paragraph = "       - " & vDateE
+                    aFrm.AddFGLine(_T("期間", "") & ": " & vDateB & " - " & vDateE)
 
                     .FontSize = 9
                     .FontBold = False : .Columns = 1
@@ -95,8 +95,8 @@ Partial Public Class fmAP309
                 ' Unmatched items keep a null ItemNo.
                 bmADODB.vSQL = bmADODB.vSQL & "   ON (i.TypeNo = mi.TypeNo and i.ItemName = mi.ItemName ) "
                 ' Both ends of the date range are inclusive.
-                bmADODB.vSQL = bmADODB.vSQL & " where i.OrderDate >= " & goFC.QuotDate(vDate1)
-                bmADODB.vSQL = bmADODB.vSQL & "   AND i.OrderDate <= " & goFC.QuotDate(vQuot)
+                bmADODB.vSQL = bmADODB.vSQL & " where i.OrderDate >= " & goFC.QuotDate(vDateB)
+                bmADODB.vSQL = bmADODB.vSQL & "   AND i.OrderDate <= " & goFC.QuotDate(vDateE)
                 bmADODB.vSQL = bmADODB.vSQL & "   AND ( i.RefKPType is NULL or i.RefKPType <> 'NI' )"
                 bmADODB.vSQL = bmADODB.vSQL & "   AND i.ItemType <> 'NI' "
                 ' When checked, zero-price and zero-amount rows are dropped. Otherwise only
