@@ -11,7 +11,7 @@ Partial Public Class fmAP309
         ' not shown.
         On Error GoTo ErrProc
 
-        Dim VP As frmVSPBlank
+        Dim frm As frmVSPBlank
         Dim FS As FitsRS
         Dim FS2 As FitsRS
         Dim sTemp As String = ""
@@ -26,7 +26,7 @@ Partial Public Class fmAP309
         Dim SumQty As Object
         Dim SumAmt As Object
         Dim vTypeAllAmt As Object
-        Dim vTypeA As Object
+        Dim vTypeName As Object
         Dim vTypeNo As Object
         Dim vItemNo As Object
         Dim vItemName As Object
@@ -39,24 +39,24 @@ Partial Public Class fmAP309
         StartDate = txtDateB.Text
         EndDate = txtDateE.Text
 
-        VP = New frmVSPBlank
+        frm = New frmVSPBlank
 
         'Windows的預設印表機
         '從登錄檔中取出印表機名稱 Start 
         StrPrinter = GetSetting("AP7", "KP", "CPrinter", "")
         ' An empty or uninstalled saved printer leaves the preview on its default device.
-        If VP.IsPrinterInstalled(StrPrinter) = False Then
+        If frm.IsPrinterInstalled(StrPrinter) = False Then
         Else
-            VP.vsp.Device = StrPrinter
+            frm.vsp.Device = StrPrinter
         End If
 
 
         Me.Cursor = Cursors.WaitCursor
 
 
-        VP.ResetPage(10)
-        VP.fvHeader = _T("類別銷售盤點表")
-        With VP.vsp
+        frm.ResetPage(10)
+        frm.fvHeader = _T("類別銷售盤點表")
+        With frm.vsp
             .StartDoc()                           '開始連續列印
             ' Every row string below uses '#' between columns and ';' to end the row, so this
             ' separator must match them all.
@@ -72,16 +72,16 @@ Partial Public Class fmAP309
             sTemp2 = _T("類別銷售盤點表")
             ' Each printed line is mirrored into the grid copy through AddFGLine, so keep the two
             ' calls paired.
-            VP.AddFGLine(sTemp2)
+            frm.AddFGLine(sTemp2)
 
             .Paragraph = _T("店別") & ": " & bmBK3.gStoreID
             sTemp2 = _T("店別") & ": " & bmBK3.gStoreID
-            VP.AddFGLine(sTemp2)
+            frm.AddFGLine(sTemp2)
 
             .FontSize = 10
             .Paragraph = _T("期間") & ": " & StartDate & "-" & EndDate
             sTemp2 = _T("期間") & ": " & StartDate & "-" & EndDate
-            VP.AddFGLine(sTemp2)
+            frm.AddFGLine(sTemp2)
             '=============== Start Here ===============
             .MarginLeft = 720
 
@@ -96,12 +96,12 @@ Partial Public Class fmAP309
                 End If
 
                 vTypeNo = fgType.Item(iRow, 1)   '類別編號
-                vTypeA = fgType.Item(iRow, 2)   '類別名稱
+                vTypeName = fgType.Item(iRow, 2)   '類別名稱
                 ' Collects the printed category numbers for the NOT IN filter, e.g. "3,5," before
                 ' the trailing comma is trimmed.
                 vList = vList & vTypeNo & ","
 
-                sTemp2 = _T("類 別") & vbTab & vTypeA
+                sTemp2 = _T("類 別") & vbTab & vTypeName
                 fglist.AddItem(sTemp2)
                 fglist.Cell(CellPropertySettings.flexcpAlignment, fglist.Rows - 1, 0) = TextAlignEnum.CenterCenter
                 fglist.Cell(CellPropertySettings.flexcpAlignment, fglist.Rows - 1, 1) = TextAlignEnum.CenterCenter
@@ -114,9 +114,9 @@ Partial Public Class fmAP309
                 .FontBold = True
                 .FontSize = 11
                 .TextAlign = VSPrinter8Lib.TextAlignSettings.taCenterMiddle
-                .Paragraph = _T("類別") & ": " & vTypeA & "(" & _T("編號") & vTypeNo & ")"
-                sTemp2 = _T("類別") & ": " & vTypeA & "(" & _T("編號") & vTypeNo & ")"
-                VP.AddFGLine(sTemp2)
+                .Paragraph = _T("類別") & ": " & vTypeName & "(" & _T("編號") & vTypeNo & ")"
+                sTemp2 = _T("類別") & ": " & vTypeName & "(" & _T("編號") & vTypeNo & ")"
+                frm.AddFGLine(sTemp2)
 
                 .CurrentY = .CurrentY + 50      '增加空白行
                 .FontBold = False
@@ -133,7 +133,7 @@ Partial Public Class fmAP309
                 .CurrentY = .CurrentY + 100      '增加空白行
                 .TextAlign = VSPrinter8Lib.TextAlignSettings.taJustMiddle
                 .AddTable(StrFmt, " ", StrHead, " ", Color.Yellow, " ")
-                VP.AddFGLine(StrHead)
+                frm.AddFGLine(StrHead)
                 ' The left join keeps sales whose item is no longer in MenuItem; their ItemNo
                 ' comes back null and prints as "X".
                 vSQL = "Select mi.ItemNo, i.ItemName, i.PriceType, i.PriceCap, Sum(i.Qty) as SumQty "
@@ -196,7 +196,7 @@ Partial Public Class fmAP309
                     sTemp2 = sTemp2 & Qty & "#"
                     sTemp2 = sTemp2 & Amt & ";"
                     .AddTable(StrFmt, StrHead, sTemp2, " ", " ", True)
-                    VP.AddFGLine(sTemp2)
+                    frm.AddFGLine(sTemp2)
 
                     ' Category subtotal; it is added to the grand total only after the loop.
                     vTypeAllAmt = vTypeAllAmt + Amt
@@ -216,10 +216,10 @@ NextRec:
                 sTemp2 = sTemp2 & FormatFS(vTypeAllAmt, "#,##0") & ";"
                 SumAmt = SumAmt + vTypeAllAmt
                 .AddTable(StrFmt, StrHead, sTemp2, " ", " ", True)
-                VP.AddFGLine(sTemp2)
+                frm.AddFGLine(sTemp2)
 
                 sTemp2 = ""
-                VP.AddFGLine(sTemp2)
+                frm.AddFGLine(sTemp2)
 LOOP_Next:
             Next
 
@@ -238,7 +238,7 @@ LOOP_Next:
                 .TextAlign = VSPrinter8Lib.TextAlignSettings.taCenterMiddle
                 .Paragraph = _T("類別: 已刪除(NA)")
                 sTemp2 = _T("類別: 已刪除(NA)")
-                VP.AddFGLine(sTemp2)
+                frm.AddFGLine(sTemp2)
 
                 .CurrentY = .CurrentY + 50      '增加空白行
                 .FontBold = False
@@ -251,7 +251,7 @@ LOOP_Next:
                 .CurrentY = .CurrentY + 100      '增加空白行
                 .TextAlign = VSPrinter8Lib.TextAlignSettings.taJustMiddle
                 .AddTable(StrFmt, " ", StrHead, " ", Color.Yellow, " ")
-                VP.AddFGLine(StrHead)
+                frm.AddFGLine(StrHead)
                 vSQL = "Select mi.ItemNo, i.ItemName, i.PriceType, i.PriceCap, Sum(i.Qty) as SumQty "
                 vSQL = vSQL & " From ORDERI i left Join MenuItem mi "
                 vSQL = vSQL & "   ON (i.TypeNo = mi.TypeNo and i.ItemName = mi.ItemName ) "
@@ -303,7 +303,7 @@ LOOP_Next:
                     sTemp2 = sTemp2 & Qty & "#"
                     sTemp2 = sTemp2 & Amt & ";"
                     .AddTable(StrFmt, StrHead, sTemp2, " ", " ", True)
-                    VP.AddFGLine(sTemp2)
+                    frm.AddFGLine(sTemp2)
 
                     vTypeAllAmt = vTypeAllAmt + Amt
                     SumQty = SumQty + Qty
@@ -320,10 +320,10 @@ NextRec1:
                 sTemp2 = sTemp2 & FormatFS(vTypeAllAmt, "#,##0") & ";"
                 SumAmt = SumAmt + vTypeAllAmt
                 .AddTable(StrFmt, StrHead, sTemp2, " ", " ", True)
-                VP.AddFGLine(sTemp2)
+                frm.AddFGLine(sTemp2)
 
                 sTemp2 = ""
-                VP.AddFGLine(sTemp2)
+                frm.AddFGLine(sTemp2)
             End If
 
             ' The note explaining "X" prints once, after all sections.
@@ -331,18 +331,18 @@ NextRec1:
                 .CurrentY = .CurrentY + 200
                 sTemp = _T("*(項次欄若是X,表示那個項目已經被刪除掉, 不存在現有MENU中了)*")
                 .Paragraph = sTemp
-                VP.AddFGLine(sTemp)
+                frm.AddFGLine(sTemp)
             End If
 
             .Paragraph = ""
             sTemp2 = ""
-            VP.AddFGLine(sTemp2)
+            frm.AddFGLine(sTemp2)
 
             ' The grand total covers every printed category plus the deleted-category section,
             ' formatted with gAmtFmt.
             .Paragraph = " [" & _T("銷售金額合計") & ":" & FormatFS(SumAmt, gAmtFmt) & "] "
             sTemp2 = " [" & _T("銷售金額合計") & ":" & FormatFS(SumAmt, gAmtFmt) & "] "
-            VP.AddFGLine(sTemp2)
+            frm.AddFGLine(sTemp2)
 
             .EndDoc()                             '結束連續列印
         End With
@@ -350,11 +350,11 @@ NextRec1:
         ' Restores the cursor before the modal preview so it does not stay busy while the window
         ' is open.
         Me.Cursor = Cursors.Default
-        VP.ShowDialog()
+        frm.ShowDialog()
 ExitProc:
         On Error Resume Next
         Me.Cursor = Cursors.Default
-        VP.Dispose()
+        frm.Dispose()
         Exit Sub
 ErrProc:
         ErrorProc("cmdTypeOrder2_Click")
