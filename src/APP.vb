@@ -42,7 +42,7 @@ Class App
 
 			' The list includes this process itself, so only a count above one means another copy
 			' with the same name is running.
-			Return If(System.Diagnostics.Process.GetProcessesByName(name).Length > 1, True, False)
+			Return System.Diagnostics.Process.GetProcessesByName(name).Length > 1
 		End Get
 	End Property
 

@@ -5,8 +5,6 @@ Partial Public Class fmAP309
     Private Sub cmdRight_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRight.Click
         On Error GoTo bError
         Dim strDate As String
-        Dim strCaption As String = ""
-        Dim strBDate As String = ""
         ' Day is forced to 01 so adding a month never lands past a short month's end.
         Dim strDateTmp As String = LeftFS(txtDateB.Text, 8) & "01"
 

@@ -157,7 +157,6 @@ initForm_Err:
     Private Sub lblDate_DoubleClick(sender As Object, e As EventArgs) Handles lblDate.DoubleClick
         On Error GoTo lblDate_DoubleClick_Err
         Dim sMsg As String = ""
-        Dim mFileName As String = ""
         ' Double-clicking the date label opens the log file. If the file is missing, its path is
         ' shown in lblMsg instead.
         If bmBase.FileExists(gLOGFile) Then
@@ -180,7 +179,6 @@ lblDate_DoubleClick_Err:
     Private Sub lblMode_DoubleClick(sender As Object, e As EventArgs) Handles lblMode.DoubleClick
         On Error GoTo lblMode_DoubleClick_Err
         Dim sMsg As String = ""
-        Dim mFileName As String = ""
         ' Double-clicking the mode label opens the error file in the same way.
         If bmBase.FileExists(gERRFile) Then
             bmBase.OpenTxtFile(gERRFile)
@@ -224,8 +222,7 @@ writeFG_Err:
     End Sub
 
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
-        Dim strTime As String = Format(Now, "HH:mm:ss")
-        lblMode.Text = strTime
+        lblMode.Text = Format(Now, "HH:mm:ss")
     End Sub
 
     Public Sub New()
@@ -279,8 +276,6 @@ txtDateE_DoubleClick_Err:
 
     Private Sub cmdLeft_Click(sender As Object, e As EventArgs) Handles cmdLeft.Click
         On Error GoTo cmdLeft_Click_Err
-        Dim sMsg As String = ""
-        Dim psErrMsg As String = ""
         Dim sDate As Date
         Dim sDateRoc As String
         ' 日期前段數字
