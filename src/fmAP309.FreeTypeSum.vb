@@ -11,8 +11,6 @@ Partial Public Class fmAP309
         On Error GoTo ErrHand
 
         Dim vPage As frmVSPBlank, rs1 As FitsRS, rs2 As FitsRS
-        Dim vTemp As String = ""
-        Dim f1 As String = ""
 
         vPage = New frmVSPBlank
         vPage.fvHeader = _T("招待分項彙總表(8cm)", "")
@@ -39,11 +37,10 @@ Partial Public Class fmAP309
         vPage.ResetPage(10, "")
         vPage.vsp.Preview = True
 
-        Dim vRecNo As Object = 0
         Dim vQDb As Object = txtDateB.Text
         Dim vQDe As Object = txtDateE.Text
         Dim vRemark As Object, vSumAmt As Object, vTotQty As Object
-        Dim rTEsti As Object, vTAmt As Object, vPMsg As Object
+        Dim vTQty As Object, vTAmt As Object, vPMsg As Object
         Dim vColTitle As Object, vColWidth As Object
         Dim vItemName As Object, vPriceCap As Object
 
@@ -77,7 +74,7 @@ Partial Public Class fmAP309
             '====印表頭====
             .FontSize = 12
             .FontBold = True
-            .TextAlign = 7
+            .TextAlign = VSPrinter8Lib.TextAlignSettings.taRightBottom
             vPMsg = _T("招待分項彙總表", "")
             .Paragraph = vPMsg  '使用 parapgrap method , 來印出內容
             .CurrentY = .CurrentY + 150 '多空一行(每行 75 個 TWIP)
@@ -91,8 +88,8 @@ Partial Public Class fmAP309
             .CurrentY = .CurrentY + 100 '多空一行(每行 75 個 TWIP)
             vPage.AddFGLine(vPMsg)
 
-            .TextAlign = 7
-            .TableBorder = 7
+            .TextAlign = VSPrinter8Lib.TextAlignSettings.taRightBottom
+            .TableBorder = VSPrinter8Lib.TableBorderSettings.tbAll
             .LineSpacing = 125
             .FontSize = 9
             ' The column and row strings rely on the TableSep above: '#' separates cells and ';'
@@ -120,7 +117,7 @@ Partial Public Class fmAP309
                 ' If no item rows match this category, only a one-line total is printed and no
                 ' table.
                 If rs2.EOF Then
-                    .TextAlign = 6
+                    .TextAlign = VSPrinter8Lib.TextAlignSettings.taLeftBottom
                     .CurrentY = .CurrentY + 200  '空一行
 
                     vPMsg = vRemark & _T("  總數量:", "") & vTotQty _
@@ -132,14 +129,14 @@ Partial Public Class fmAP309
                     .Paragraph = vPMsg  '使用 parapgrap method , 來印出內容
                     vPage.AddFGLine(vPMsg)
 
-                    .TextAlign = 7
+                    .TextAlign = VSPrinter8Lib.TextAlignSettings.taRightBottom
                 Else
-                    .TextAlign = 6
+                    .TextAlign = VSPrinter8Lib.TextAlignSettings.taLeftBottom
                     vPMsg = _T("類別", "") & ":" & vRemark
                     .Paragraph = vPMsg  '使用 parapgrap method , 來印出內容
                     vPage.AddFGLine(vPMsg)
 
-                    .TextAlign = 7
+                    .TextAlign = VSPrinter8Lib.TextAlignSettings.taRightBottom
                     .CurrentY = .CurrentY + 50
 
                     .AddTable(vColWidth, "", vColTitle)
@@ -148,7 +145,7 @@ Partial Public Class fmAP309
                     Do Until rs2.EOF
                         vItemName = rs2("ItemName") & ""
                         vTAmt = ValFS(rs2("TAmt") & "")
-                        rTEsti = ValFS(rs2("TQty") & "")
+                        vTQty = ValFS(rs2("TQty") & "")
                         vPriceCap = rs2("PriceCap") & ""    'Group Price Capacity
 
                         vPMsg = ""
@@ -161,7 +158,7 @@ Partial Public Class fmAP309
                         End If
                         ' The item amount is printed unformatted, while the category total goes
                         ' through FormatFS with gAmtFmt.
-                        vPMsg = vPMsg & rTEsti & "#" & vTAmt & ";"
+                        vPMsg = vPMsg & vTQty & "#" & vTAmt & ";"
                         .AddTable(vColWidth, vColTitle, vPMsg, "", "", True)
                         vPage.AddFGLine(vPMsg)
                         rs2.MoveNext()
@@ -177,7 +174,7 @@ Partial Public Class fmAP309
                     .Paragraph = vPMsg  '使用 parapgrap method , 來印出內容
                     vPage.AddFGLine(vPMsg)
 
-                    .TextAlign = 7
+                    .TextAlign = VSPrinter8Lib.TextAlignSettings.taRightBottom
                 End If
                 rs1.MoveNext()
             Loop
