@@ -5,12 +5,10 @@ Partial Public Class fmAP309
         On Error GoTo Err
         Dim hdaPrinter As Object
         Dim rs1 As FitsRS, rs2 As FitsRS
-        Dim hfilename As String = ""
-        Dim hsDateText As String = ""
-        Dim htmp1, htmp2, htmp3, htmp4 As Object
+        Dim hPriceCap, vDateE, hColFmt, hColTitle As Object
         Dim htotqty, htotprc, hSumQty, hSumPrc As Object
-        Dim hNODO, hTitle, hCtrl, hSDate, hDay As Object
-        Dim hCol1 As Object
+        Dim hNODO, hTitle, hRemark, hSDate, hDay As Object
+        Dim hItemName As Object
 
         Dim frmV As New frmVSPBlank
         frmV.fvHeader = bmBase._T("招待分項統計表(8cm)", "")
@@ -38,7 +36,7 @@ Partial Public Class fmAP309
 
         hNODO = 0
         hSDate = bmBase.CVDate(Me.txtDateB.Text)
-        htmp2 = bmBase.CVDate(Me.txtDateE.Text)
+        vDateE = bmBase.CVDate(Me.txtDateE.Text)
 
         vSQL = "select " & " Remark , " & _
         "sum(Qty) as SumQty , " & _
@@ -47,7 +45,7 @@ Partial Public Class fmAP309
 
         ' Both ends of the date range are inclusive.
         vSQL = vSQL & " where OrderDate >= " & goFC.QuotDate(hSDate)
-        vSQL = vSQL & " AND OrderDate <= " & goFC.QuotDate(htmp2)
+        vSQL = vSQL & " AND OrderDate <= " & goFC.QuotDate(vDateE)
         '折扣不能有負屬性
         vSQL = vSQL & " And ( Price > 0 And Amt = 0 ) "
         ' Zero-quantity rows are left out of the per-category totals.
@@ -80,7 +78,7 @@ Partial Public Class fmAP309
             frmV.AddFGLine(hTitle)
             .FontSize = 9
             .FontBold = False
-            hTitle = bmBase._T("統計期間", "") & ": " & Format(hSDate, gCalendar) & " - " & Format(htmp2, gCalendar)
+            hTitle = bmBase._T("統計期間", "") & ": " & Format(hSDate, gCalendar) & " - " & Format(vDateE, gCalendar)
             .Paragraph = hTitle
             .CurrentY += 100
             frmV.AddFGLine(hTitle)
@@ -91,23 +89,23 @@ Partial Public Class fmAP309
 
             ' The column widths are 1000, 1800 and 1000 twips; '<' left-aligns and '>'
             ' right-aligns the cell.
-            htmp3 = "<1000#<1800#>1000;"
-            htmp4 = bmBase._T("日期#項目名稱#數量/金額;", "")
+            hColFmt = "<1000#<1800#>1000;"
+            hColTitle = bmBase._T("日期#項目名稱#數量/金額;", "")
 
             htotqty = 0
 
             While Not rs1.EOF
                 ' Appending "" turns a DBNull remark into an empty string, so the query below
                 ' still gets a quoted value.
-                hCtrl = rs1("Remark") & ""
+                hRemark = rs1("Remark") & ""
                 htotqty = bmBase.ValFS(rs1("SumQty") & "")
                 htotprc = bmBase.ValFS(rs1("SumAmt") & "")
 
                 vSQL = "Select OrderDate , ItemName , PriceCap , sum(Qty) as TQty , sum(Qty * Price) as TAmt from OrderI "
                 vSQL = vSQL & " where OrderDate >= " & goFC.QuotDate(hSDate)
-                vSQL = vSQL & " AND OrderDate <= " & goFC.QuotDate(htmp2)
+                vSQL = vSQL & " AND OrderDate <= " & goFC.QuotDate(vDateE)
                 vSQL = vSQL & " And Price > 0 And Amt = 0  "
-                vSQL = vSQL & " And Remark = " & bmBase.QuotStr(hCtrl, False)
+                vSQL = vSQL & " And Remark = " & bmBase.QuotStr(hRemark, False)
                 vSQL = vSQL & " Group by OrderDate , ItemName , PriceCap"
                 vSQL = vSQL & " Order by OrderDate , ItemName , PriceCap"
                 rs2 = goFC.Execute(vSQL, 0)
@@ -117,7 +115,7 @@ Partial Public Class fmAP309
                 If rs2.EOF Then
                     .TextAlign = VSPrinter8Lib.TextAlignSettings.taLeftMiddle
                     .CurrentY += 200
-                    hTitle = hCtrl & bmBase._T("  總數量", "") & ":" & htotqty & bmBase._T("  總金額", "") & ":" & bmBase.FormatFS(htotprc, gAmtFmt)
+                    hTitle = hRemark & bmBase._T("  總數量", "") & ":" & htotqty & bmBase._T("  總金額", "") & ":" & bmBase.FormatFS(htotprc, gAmtFmt)
                     .Paragraph = hTitle
                     frmV.AddFGLine(hTitle)
                     hTitle = ""
@@ -126,38 +124,38 @@ Partial Public Class fmAP309
                     .TextAlign = VSPrinter8Lib.TextAlignSettings.taCenterMiddle
                 Else
                     .TextAlign = VSPrinter8Lib.TextAlignSettings.taLeftMiddle
-                    hTitle = bmBase._T("類別", "") & ":" & hCtrl
+                    hTitle = bmBase._T("類別", "") & ":" & hRemark
                     .Paragraph = hTitle
                     frmV.AddFGLine(hTitle)
                     .TextAlign = VSPrinter8Lib.TextAlignSettings.taCenterMiddle
 
                     .CurrentY += 50
-                    .AddTable(htmp3, "", htmp4)
-                    frmV.AddFGLine(htmp4)
+                    .AddTable(hColFmt, "", hColTitle)
+                    frmV.AddFGLine(hColTitle)
 
                     While Not rs2.EOF
-                        hCol1 = rs2("ItemName") & ""
+                        hItemName = rs2("ItemName") & ""
                         hSumPrc = bmBase.ValFS(rs2("TAmt") & "")
                         hSumQty = bmBase.ValFS(rs2("TQty") & "")
 
                         hDay = rs2("OrderDate") & ""
                         ' This gives the month and day followed by the weekday in brackets.
                         hDay = bmBase.FormatFS(hDay, "MM-dd") & "(" & bmBase.CWeekDay(hDay) & ")"
-                        htmp1 = rs2("PriceCap") & ""
+                        hPriceCap = rs2("PriceCap") & ""
                         hTitle = ""
                         hTitle = hTitle & hDay & "#"
                         ' PriceCap is joined to the item name with a dash, e.g. "ItemName-Cap";
                         ' when it is blank the name stands alone.
-                        If htmp1 <> "" Then
-                            hTitle = hTitle & hCol1 & "-" & htmp1 & "#"
+                        If hPriceCap <> "" Then
+                            hTitle = hTitle & hItemName & "-" & hPriceCap & "#"
                         Else
-                            hTitle = hTitle & hCol1 & "#"
+                            hTitle = hTitle & hItemName & "#"
                         End If
                         ' The last cell reads quantity/value, e.g. 3 items at 150 print as
                         ' "3/450".
                         hTitle = hTitle & hSumQty & "/" & hSumPrc & ";"
 
-                        .AddTable(htmp3, htmp4, hTitle, "", "", True)
+                        .AddTable(hColFmt, hColTitle, hTitle, "", "", True)
                         frmV.AddFGLine(hTitle)
                         rs2.MoveNext()
                     End While
@@ -165,7 +163,7 @@ Partial Public Class fmAP309
                     .CurrentY += 200
                     ' The totals come from the summary query rs1, not from adding up the detail
                     ' rows printed above.
-                    hTitle = bmBase._T("[" & hCtrl & "] 總數量:", "") & htotqty & bmBase._T("  總金額", "") & ":" & bmBase.FormatFS(htotprc, gAmtFmt)
+                    hTitle = bmBase._T("[" & hRemark & "] 總數量:", "") & htotqty & bmBase._T("  總金額", "") & ":" & bmBase.FormatFS(htotprc, gAmtFmt)
                     .Paragraph = hTitle
                     frmV.AddFGLine(hTitle)
                     hTitle = ""
@@ -199,8 +197,6 @@ Err:
     Private Sub cmdKPortFree_Click(sender As System.Object, e As System.EventArgs) Handles cmdKPortFree.Click
         On Error GoTo Err
         Dim rs As FitsRS
-        Dim strFile As String = ""
-        Dim hsdate As String = ""
         Dim hdaPrinter As Object
         Dim vSDate As Object = txtDateB.Text
         Dim vEDate As Object = txtDateE.Text
@@ -225,7 +221,7 @@ Err:
 
             If .PageWidth > 5000 Then .Columns = 2
             Dim htmp2 As Object
-            Dim Temp As Object
+            Dim hKPName As Object
             .FontSize = 12
             .FontBold = True
             .TextAlign = VSPrinter8Lib.TextAlignSettings.taCenterMiddle
@@ -276,8 +272,8 @@ Err:
                 hRowSum = hRowSum + hSumPrc
                 ' When a code has no description, the code itself plus "廚房" is used as the
                 ' department name.
-                If Not bmADODB.GetCodeDscp("KPTYPE", hKPtyp, Temp, "", Nothing) Then Temp = hKPtyp & bmBase._T("廚房", "")
-                htmp2 = Temp & "#"
+                If Not bmADODB.GetCodeDscp("KPTYPE", hKPtyp, hKPName, "", Nothing) Then hKPName = hKPtyp & bmBase._T("廚房", "")
+                htmp2 = hKPName & "#"
                 htmp2 = htmp2 & hKPtyp & "#"
                 htmp2 = htmp2 & bmBase.FormatFS(hSumPrc, gAmtFmt) & ";"
                 .AddTable(hFmt1, hTitle, htmp2, System.Drawing.Color.Yellow, "", True)
