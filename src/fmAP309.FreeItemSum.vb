@@ -12,7 +12,6 @@ Partial Public Class fmAP309
         Dim lsPrinter
         Dim frmR As New frmVSPBlank
         Dim aRS As FitsRS
-        Dim lsSql As String = "" : Dim lsSql2 As String = ""
 
         frmR.ResetPage(5, "")
 
@@ -29,10 +28,9 @@ Partial Public Class fmAP309
         Cursor = Cursors.WaitCursor
         frmR.vsp.Preview = True
 
-        Dim llAmt As Object = 0
         Dim lsDateB As Object = txtDateB.Text
         Dim lsDateE As Object = txtDateE.Text
-        Dim lsTmp, lsTmp2, lsTmp4
+        Dim lsTmp, lsTmp2, lsItemName
 
 
         '報表顯示
@@ -82,10 +80,10 @@ Partial Public Class fmAP309
             frmR.AddFGLine("")
 
             ' Column layout: "<" left-aligned, ">" right-aligned, widths in twips.
-            Dim lsTW39 As Object = "<2000#>700#>900;"
+            Dim lsColFmt As Object = "<2000#>700#>900;"
             lsTmp2 = _T("項目名稱#數量#金額;", "")
             lsTmp = lsTmp2
-            .AddTable(lsTW39, "", lsTmp2)
+            .AddTable(lsColFmt, "", lsTmp2)
             frmR.AddFGLine(lsTmp)
 
 
@@ -96,15 +94,15 @@ Partial Public Class fmAP309
 
             While Not aRS.EOF
                 ' Appending "" turns a database Null into an empty string before conversion.
-                lsTmp4 = CStr(aRS("ItemName") & "")
+                lsItemName = CStr(aRS("ItemName") & "")
                 llfQty = ValFS(CStr(aRS("SumQty") & ""))
                 llfAmt = ValFS(CStr(aRS("SumAmt") & ""))
 
                 lsTmp = ""
-                lsTmp = lsTmp & lsTmp4 & "#"
+                lsTmp = lsTmp & lsItemName & "#"
                 lsTmp = lsTmp & llfQty & "#"
                 lsTmp = lsTmp & llfAmt & ";"
-                .AddTable(lsTW39, lsTmp2, lsTmp, "", "", True)
+                .AddTable(lsColFmt, lsTmp2, lsTmp, "", "", True)
                 frmR.AddFGLine(lsTmp)
 
                 llZQty = llZQty + llfQty
@@ -185,7 +183,6 @@ ErrHand:
         Dim lsPrinter
         Dim frmR As New frmVSPBlank
         Dim aRS As FitsRS
-        Dim lsSql As String = "" : Dim lsSql2 As String = ""
 
         lsPrinter = GetSetting("AP7", "KP", "CPrinter", "")
         If Not frmR.IsPrinterInstalled(lsPrinter) Then
@@ -200,7 +197,7 @@ ErrHand:
 
         Dim lsW, lsTmp, lsTmp2
 
-        Dim llfQty As Object
+        Dim llfAmt As Object
         Dim lsUserID As Object
         Dim lsTypeID As Object
         Dim lsUserID1 As Object
@@ -264,7 +261,7 @@ ErrHand:
                 lsUserID = CStr(aRS("OrderUserID") & "")
                 lsTypeID = CStr(aRS("Remark") & "")
                 ' Holds the summed amount, not a quantity.
-                llfQty = ValFS(CStr(aRS("SumAmt") & ""))
+                llfAmt = ValFS(CStr(aRS("SumAmt") & ""))
 
                 ' Subtotals rely on the ORDER BY keeping each user's rows contiguous; a change of
                 ' user closes the previous user's block.
@@ -285,13 +282,13 @@ ErrHand:
                 Else
                     lsTmp = lsUserID & "#"
                 End If
-                llZAmt = llZAmt + llfQty
+                llZAmt = llZAmt + llfAmt
                 ' llZAll starts as Nothing, which late-bound addition treats as zero. For example,
                 ' 120 + 80 gives 200.
-                llZAll = llZAll + llfQty
+                llZAll = llZAll + llfAmt
 
                 lsTmp = lsTmp & lsTypeID & "#"
-                lsTmp = lsTmp & FormatFS(llfQty, gAmtFmt) & ";"
+                lsTmp = lsTmp & FormatFS(llfAmt, gAmtFmt) & ";"
 
                 .AddTable(lsW, lsTmp2, lsTmp, System.Drawing.Color.Yellow, "", True)
                 frmR.AddFGLine(lsTmp)
