@@ -15,15 +15,13 @@ Partial Public Class fmAP309
         Dim frmVSPBlank1 As frmVSPBlank
         Dim rsT As FitsRS
         Dim rs As FitsRS
-        Dim sFieldList As String = ""
-        Dim sCriteria As String = ""
         Dim objPrinter As Object
         Dim tmpStr As Object
-        Dim tmpDateS As Object
-        Dim tmpDateB As Object
-        Dim tmpDateC As Object
-        Dim tmpInt As Object
-        Dim tmpInt1 As Object
+        Dim tmpTotAmt As Object
+        Dim tmpTypeAmt As Object
+        Dim tmpTypeQty As Object
+        Dim tmpWidth As Object
+        Dim tmpTitle As Object
         Dim Price1Cap As Object
         Dim Price2Cap As Object
         Dim Price3Cap As Object
@@ -34,9 +32,9 @@ Partial Public Class fmAP309
         Dim tmpQty As Object
         Dim tmpAmt As Object
         Dim TypeName As Object
-        Dim test As Object = txtDateB.Text
-        Dim test2 As Object = txtDateE.Text
-        Dim tmpDate As Object = CVDate(test)
+        Dim vDateB As Object = txtDateB.Text
+        Dim vDateE As Object = txtDateE.Text
+        Dim tmpDate As Object = CVDate(vDateB)
 
         Cursor = System.Windows.Forms.Cursors.WaitCursor
         DoEvents()
@@ -79,40 +77,40 @@ Partial Public Class fmAP309
                 .Paragraph = _T("店名", "") & ": " & gStoreID
                 tmpStr = _T("店名", "") & ": " & gStoreID
                 frmVSPBlank1.AddFGLine(tmpStr)
-                .Paragraph = _T("期間", "") & ": " & test & "-" & test2
-                tmpStr = _T("期間", "") & ": " & test & "-" & test2
+                .Paragraph = _T("期間", "") & ": " & vDateB & "-" & vDateE
+                tmpStr = _T("期間", "") & ": " & vDateB & "-" & vDateE
                 frmVSPBlank1.AddFGLine(tmpStr)
                 .FontSize = 10
                 .FontBold = False
                 ' Column widths for item, price, quantity and amount; '>' right-aligns the three
                 ' number columns.
-                tmpInt = "2500#>550#>570#>900;"
-                tmpInt1 = _T("品  項#單價#數量#金額;", "")
-                frmVSPBlank1.AddFGLine(tmpInt1)
+                tmpWidth = "2500#>550#>570#>900;"
+                tmpTitle = _T("品  項#單價#數量#金額;", "")
+                frmVSPBlank1.AddFGLine(tmpTitle)
             Else
                 .FontSize = 10
                 .FontBold = True
                 .Paragraph = _T("類別試吃統計表", "")
                 .Paragraph = _T("店名", "") & ": " & gStoreID
-                .Paragraph = _T("期間", "") & ": " & test
-                .Paragraph = "       - " & test2
+                .Paragraph = _T("期間", "") & ": " & vDateB
+                .Paragraph = "       - " & vDateE
                 .FontSize = 9
                 .FontBold = False
                 .Columns = 1
-                tmpInt = "2000#>550#>550#>750;"
-                tmpInt1 = _T("品  項#單價#數量#金額;", "")
-                frmVSPBlank1.AddFGLine(tmpInt1)
+                tmpWidth = "2000#>550#>550#>750;"
+                tmpTitle = _T("品  項#單價#數量#金額;", "")
+                frmVSPBlank1.AddFGLine(tmpTitle)
                 .TextAlign = VSPrinter8Lib.TextAlignSettings.taRightMiddle
             End If
 
-            tmpDateS = 0
+            tmpTotAmt = 0
 
             vSQL = "Select i.TypeNo, mi.ItemNo, i.ItemName, Sum(Qty) as SumQty, Sum(Amt) as SumAmt"
             vSQL = vSQL & " From ORDERI i Left Join MenuItem mi "
             ' The left join keeps order lines with no matching menu item; their ItemNo is NULL.
             vSQL = vSQL & "   ON (i.TypeNo = mi.TypeNo and i.ItemName = mi.ItemName ) "
-            vSQL = vSQL & " where i.OrderDate >= " & goFC.QuotDate(test)
-            vSQL = vSQL & "   AND i.OrderDate <= " & goFC.QuotDate(test2)
+            vSQL = vSQL & " where i.OrderDate >= " & goFC.QuotDate(vDateB)
+            vSQL = vSQL & "   AND i.OrderDate <= " & goFC.QuotDate(vDateE)
             ' NULL is listed on its own because "RefKPType <> 'NI'" alone is never true for NULL
             ' rows, which would drop them.
             vSQL = vSQL & "   AND ( i.RefKPType is NULL or i.RefKPType <> 'NI' )"
@@ -131,15 +129,15 @@ Partial Public Class fmAP309
                 ' tmpTypeNo starts empty, so no subtotal is printed before the first category.
                 If curStr <> tmpTypeNo Then
                     If tmpTypeNo <> "" Then
-                        tmpStr = _T("類別", "") & ": " & TypeName & _T("#合計#", "") & tmpDateC & "#" & FormatFS(tmpDateB, gAmtFmt)
-                        .AddTable(tmpInt, "", tmpStr)
+                        tmpStr = _T("類別", "") & ": " & TypeName & _T("#合計#", "") & tmpTypeQty & "#" & FormatFS(tmpTypeAmt, gAmtFmt)
+                        .AddTable(tmpWidth, "", tmpStr)
                         frmVSPBlank1.AddFGLine(tmpStr)
                         .Paragraph = ""
                     End If
-                    ' Category quantity (tmpDateC) and amount (tmpDateB) restart per category;
-                    ' tmpDateS runs over the whole report.
-                    tmpDateC = 0
-                    tmpDateB = 0
+                    ' Category quantity (tmpTypeQty) and amount (tmpTypeAmt) restart per category;
+                    ' tmpTotAmt runs over the whole report.
+                    tmpTypeQty = 0
+                    tmpTypeAmt = 0
                     vSQL = "Select * FROM MENUTYPE"
                     vSQL = vSQL & " WHERE TypeNo = " & ValFS(curStr)
                     rsT = goFC.Execute(vSQL, 0)
@@ -155,9 +153,9 @@ Partial Public Class fmAP309
                         Price2Cap = rsT!Price2Cap & ""
                         Price3Cap = rsT!Price3Cap & ""
                     End If
-                    tmpInt1 = _T("品項名稱#單價#", "") & _T("數量#銷售額;", "")
-                    .AddTable(tmpInt, "", tmpInt1)
-                    frmVSPBlank1.AddFGLine(tmpInt1)
+                    tmpTitle = _T("品項名稱#單價#", "") & _T("數量#銷售額;", "")
+                    .AddTable(tmpWidth, "", tmpTitle)
+                    frmVSPBlank1.AddFGLine(tmpTitle)
                     tmpTypeNo = curStr
                 End If
 
@@ -178,25 +176,25 @@ Partial Public Class fmAP309
                 ' The stored amount is zero, so the value is the menu price times quantity, e.g.
                 ' price 120 and quantity 3 give 360.
                 tmpAmt = ValFS(Price1) * tmpQty
-                tmpDateC = tmpDateC + tmpQty
-                tmpDateB = tmpDateB + tmpAmt
-                tmpDateS = tmpDateS + tmpAmt
+                tmpTypeQty = tmpTypeQty + tmpQty
+                tmpTypeAmt = tmpTypeAmt + tmpAmt
+                tmpTotAmt = tmpTotAmt + tmpAmt
                 tmpStr = tmpItemName & "#"
                 tmpStr = tmpStr & Price1 & "#"
                 tmpStr = tmpStr & tmpQty & "#" & FormatFS(tmpAmt, gAmtFmt)
-                .AddTable(tmpInt, tmpInt1, tmpStr, "", "", True)
+                .AddTable(tmpWidth, tmpTitle, tmpStr, "", "", True)
                 frmVSPBlank1.AddFGLine(tmpStr)
                 rs.MoveNext()
             Loop
             ' The last category has no following break, so its subtotal is written after the loop.
             If tmpTypeNo <> "" Then
-                tmpStr = _T("類別", "") & ": " & TypeName & _T("#合計#", "") & tmpDateC & "#" & FormatFS(ValFS(tmpDateB), gAmtFmt)
+                tmpStr = _T("類別", "") & ": " & TypeName & _T("#合計#", "") & tmpTypeQty & "#" & FormatFS(ValFS(tmpTypeAmt), gAmtFmt)
                 frmVSPBlank1.AddFGLine(tmpStr)
-                .AddTable(tmpInt, "", tmpStr)
+                .AddTable(tmpWidth, "", tmpStr)
             End If
             .Paragraph = ""
-            .Paragraph = _T(" [試吃金額合計:", "") & FormatFS(tmpDateS, gAmtFmt) & "] "
-            tmpStr = _T(" [試吃金額合計:", "") & FormatFS(tmpDateS, gAmtFmt) & "]"
+            .Paragraph = _T(" [試吃金額合計:", "") & FormatFS(tmpTotAmt, gAmtFmt) & "] "
+            tmpStr = _T(" [試吃金額合計:", "") & FormatFS(tmpTotAmt, gAmtFmt) & "]"
             frmVSPBlank1.AddFGLine(tmpStr)
             .Columns = 1
             .EndDoc()
