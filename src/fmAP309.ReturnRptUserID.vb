@@ -12,7 +12,6 @@ Partial Public Class fmAP309
         Dim vB1Width As Object
         Dim vB1Title As Object
         Dim vStr As String = ""
-        Dim vOrderTable As String = ""
         Dim vCPrinter As Object
         Dim vDateB As Object = txtDateB.Text
         Dim vDateE As Object = txtDateE.Text
@@ -151,11 +150,10 @@ ErrHand:
         Dim vB1Width As Object
         Dim vB1Title As Object
         Dim vStr As String = ""
-        Dim vOrderTable As String = ""
         Dim vCPrinter As Object
         Dim vDateB As Object
         Dim vDateE As Object
-        Dim vItemID As Object
+        Dim vGroupKey As Object
         Dim vItemAmt As Object
         Dim vTotAmt As Object
         Dim vSQLCond As Object
@@ -167,7 +165,7 @@ ErrHand:
 
         vB1.fvHeader = _T("退菜分項統計表 (8cm)", "")
 
-        Dim vTmp As Object
+        Dim vWeekDay As Object
 
         vDateB = txtDateB.Text
         vDateE = txtDateE.Text
@@ -260,11 +258,11 @@ ErrHand:
                 .AddTable(vB1Width, "", vB1Title, "", "", True)
                 vB1.AddFGLine(vB1Title)
                 While Not vRs.EOF
-                    vItemID = vRs("OrderDate") & ""
+                    vGroupKey = vRs("OrderDate") & ""
                     ' The weekday is taken from the raw OrderDate before it is reformatted as
                     ' yyyyMMdd.
-                    vTmp = CWeekDay(vItemID)
-                    vItemID = FormatFS(vItemID, "yyyyMMdd")
+                    vWeekDay = CWeekDay(vGroupKey)
+                    vGroupKey = FormatFS(vGroupKey, "yyyyMMdd")
                     vItemAmt = ValFS(vRs("Amt") & "")
                     ' Groups that net to zero are left out of the table.
                     If vItemAmt = 0 Then GoTo ContinueLine
@@ -275,8 +273,8 @@ ErrHand:
                         ' 0.5, Int gives 1230, and dividing by 100 gives 12.3%.
                         vAmtPerc = Int(vItemAmt * 10000 / vTotAmt + 0.5) / 100
                     End If
-                    vStr = vItemID & "#"
-                    vStr &= vTmp & "#"
+                    vStr = vGroupKey & "#"
+                    vStr &= vWeekDay & "#"
                     vStr &= vItemAmt & "#"
                     vStr &= vAmtPerc & "%;"
                     .AddTable(vB1Width, vB1Title, vStr, "", "", True)
@@ -304,7 +302,7 @@ ContinueLine:
                 .AddTable(vB1Width, "", vB1Title, "", "", True)
                 vB1.AddFGLine(vB1Title)
                 While Not vRs.EOF
-                    vItemID = vRs("OrderUserID") & ""
+                    vGroupKey = vRs("OrderUserID") & ""
                     vItemAmt = ValFS(vRs("Amt") & "")
                     If vItemAmt = 0 Then GoTo ContinueLine02
                     If vTotAmt = 0 Then
@@ -312,7 +310,7 @@ ContinueLine:
                     Else
                         vAmtPerc = Int(vItemAmt * 10000 / vTotAmt + 0.5) / 100
                     End If
-                    vStr = vItemID & "#"
+                    vStr = vGroupKey & "#"
                     vStr &= vItemAmt & "#"
                     vStr &= vAmtPerc & "%;"
                     .AddTable(vB1Width, vB1Title, vStr, "", "", True)
@@ -340,7 +338,7 @@ ContinueLine02:
                 .AddTable(vB1Width, "", vB1Title, "", "", True)
                 vB1.AddFGLine(vB1Title)
                 While Not vRs.EOF
-                    vItemID = vRs("Remark") & ""
+                    vGroupKey = vRs("Remark") & ""
                     vItemAmt = ValFS(vRs("Amt") & "")
                     If vItemAmt = 0 Then GoTo ContinueLine03
                     If vTotAmt = 0 Then
@@ -348,7 +346,7 @@ ContinueLine02:
                     Else
                         vAmtPerc = Int(vItemAmt * 10000 / vTotAmt + 0.5) / 100
                     End If
-                    vStr = vItemID & "#"
+                    vStr = vGroupKey & "#"
                     vStr &= vItemAmt & "#"
                     vStr &= vAmtPerc & "%;"
                     .AddTable(vB1Width, vB1Title, vStr, "", "", True)
