@@ -16,7 +16,6 @@ Partial Public Class fmAP309
 
         Dim oRes As FitsRS
         Dim obj As frmVSPBlank
-        Dim vX As String = ""
         Dim vY As String = ""
         Dim vDateB, vDateE, vItemName, vCPrinter As Object
         Dim vDate As Object
@@ -157,8 +156,7 @@ EndSub:
 
         Dim oRes As FitsRS
         Dim obj As frmVSPBlank
-        Dim vX As String = ""
-        Dim vY As String = ""
+        Dim vMsg As String = ""
         Dim vDateB, vDateE, vCPrinter As Object
         Dim vOrderTime, vItemName, vOrderUserID, vRemark As Object
         Dim vQty As Object
@@ -176,8 +174,8 @@ EndSub:
         ' The order check runs only when both dates are filled in.
         If vDateB <> "" And vDateE <> "" Then
             If vDateB > vDateE Then
-                vX = _T("日期設定錯誤", "")
-                DisplblMsg(lblMsg, vX, 0)
+                vMsg = _T("日期設定錯誤", "")
+                DisplblMsg(lblMsg, vMsg, 0)
                 ' Leaving through EndSub re-enables the form and resets the cursor.
                 GoTo EndSub
             End If
@@ -198,8 +196,8 @@ EndSub:
             End If
         End If
 
-        vX = _T("開始列印", "")
-        DisplblMsg(lblMsg, vX, 0)
+        vMsg = _T("開始列印", "")
+        DisplblMsg(lblMsg, vMsg, 0)
         Enabled = False
 
         '主檔..
@@ -300,8 +298,8 @@ EndSub:
 
         obj.ShowDialog()
 
-        vX = _T("列印完成", "")
-        DisplblMsg(lblMsg, vX, 0)
+        vMsg = _T("列印完成", "")
+        DisplblMsg(lblMsg, vMsg, 0)
 
         GoTo EndSub
 ErrorHandler:
