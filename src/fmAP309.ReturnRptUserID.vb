@@ -43,14 +43,14 @@ Partial Public Class fmAP309
             If .PageWidth > 5000 Then .Columns = 2
             .FontSize = 12
             .FontBold = True
-            .TextAlign = CType(7, VSPrinter8Lib.TextAlignSettings)
+            .TextAlign = VSPrinter8Lib.TextAlignSettings.taRightBottom
             .Paragraph = _T("點單人員退菜統計表", "")
             .CurrentY += 150
             vB1.AddFGLine(_T("點單人員退菜統計表", ""))
 
             .FontSize = 9
             .FontBold = False
-            .TextAlign = CType(6, VSPrinter8Lib.TextAlignSettings)
+            .TextAlign = VSPrinter8Lib.TextAlignSettings.taLeftBottom
             .Paragraph = _T("統計期間", "") & ": " & vDateB & _T(" 至 ", "") & vDateE
             .CurrentY += 150
             vB1.AddFGLine(_T("統計期間", "") & ": " & vDateB & _T(" 至 ", "") & vDateE)
@@ -228,14 +228,14 @@ ErrHand:
             .MarginLeft = 200
             .StartDoc()
             If .PageWidth > 5000 Then .Columns = 2
-            .TextAlign = CType(7, VSPrinter8Lib.TextAlignSettings)
+            .TextAlign = VSPrinter8Lib.TextAlignSettings.taRightBottom
             .FontSize = 12
             .FontBold = True
             vStr = _T("退菜統計表", "")
             .Paragraph = vStr
             vB1.AddFGLine(vStr)
             .CurrentY += 150
-            .TextAlign = CType(6, VSPrinter8Lib.TextAlignSettings)
+            .TextAlign = VSPrinter8Lib.TextAlignSettings.taLeftBottom
             .Paragraph = _T("店名", "") & ": " & gStoreID
             vB1.AddFGLine(_T("店名", "") & ": " & gStoreID)
             .CurrentY += 50
