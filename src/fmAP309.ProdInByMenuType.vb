@@ -20,7 +20,7 @@ Partial Public Class fmAP309
 
         Dim frm As New frmVSPBlank
         Dim sPrinter As Object
-        Dim sPageOption As Object
+        Dim sLine As Object
         sPrinter = GetSetting("AP7", "KP", "CPrinter", "")
         If sPrinter <> "" Then
             If frm.IsPrinterInstalled(sPrinter) Then
@@ -59,11 +59,11 @@ Partial Public Class fmAP309
                 .TextAlign = VSPrinter8Lib.TextAlignSettings.taLeftTop
                 .Paragraph = _T("    類別轉入統計表")
                 .Paragraph = _T("店名") & ": " & gStoreID
-                sPageOption = _T("店名") & ": " & gStoreID
-                frm.AddFGLine(sPageOption)
+                sLine = _T("店名") & ": " & gStoreID
+                frm.AddFGLine(sLine)
                 .Paragraph = _T("期間") & ": " & vDateB & "-" & vDateE
-                sPageOption = _T("期間") & ": " & vDateB & "-" & vDateE
-                frm.AddFGLine(sPageOption)
+                sLine = _T("期間") & ": " & vDateB & "-" & vDateE
+                frm.AddFGLine(sLine)
 
                 .FontSize = 10
                 .FontBold = False
@@ -115,12 +115,12 @@ Partial Public Class fmAP309
                     ' On the first row sLastTypeNo is still Nothing, which compares equal to "",
                     ' so no subtotal is printed before the first category.
                     If sLastTypeNo <> "" Then
-                        sPageOption = _T("類別") & ": " & sTypeName & _T("#合計#") & vSubQty & "#" & FormatFS(vSubAmt, gAmtFmt)
+                        sLine = _T("類別") & ": " & sTypeName & _T("#合計#") & vSubQty & "#" & FormatFS(vSubAmt, gAmtFmt)
 
-                        .AddTable(sFmt, "", sPageOption)
+                        .AddTable(sFmt, "", sLine)
                         ' Every printed row is also passed to AddFGLine, so keep the two calls in
                         ' step.
-                        frm.AddFGLine(sPageOption)
+                        frm.AddFGLine(sLine)
                         .Paragraph = ""
                     End If
 
@@ -175,17 +175,17 @@ Partial Public Class fmAP309
                 vSubAmt = vSubAmt + vAmt
                 vTotAmt = vTotAmt + vAmt
 
-                sPageOption = sItemName & "#"
-                sPageOption = sPageOption & nPrice & "#"
-                sPageOption = sPageOption & vQty & "#"
-                sPageOption = sPageOption & FormatFS(vAmt, gAmtFmt)
+                sLine = sItemName & "#"
+                sLine = sLine & nPrice & "#"
+                sLine = sLine & vQty & "#"
+                sLine = sLine & FormatFS(vAmt, gAmtFmt)
 
                 ' Zero-quantity items are not printed, but they still pass through the subtotals.
                 If vQty = 0 Then
                     'do nothing
                 Else
-                    .AddTable(sFmt, sHeader, sPageOption, "", "", True)
-                    frm.AddFGLine(sPageOption)
+                    .AddTable(sFmt, sHeader, sLine, "", "", True)
+                    frm.AddFGLine(sLine)
                 End If
 
                 oRs.MoveNext()
@@ -193,14 +193,14 @@ Partial Public Class fmAP309
 
             ' The loop only prints a subtotal when the type changes, so the last category's
             ' subtotal is printed here.
-            sPageOption = _T("類別") & ": " & sTypeName & _T("#合計#") & vSubQty & "#" & FormatFS(ValFS(vSubAmt), gAmtFmt)
-            frm.AddFGLine(sPageOption)
-            .AddTable(sFmt, "", sPageOption)
+            sLine = _T("類別") & ": " & sTypeName & _T("#合計#") & vSubQty & "#" & FormatFS(ValFS(vSubAmt), gAmtFmt)
+            frm.AddFGLine(sLine)
+            .AddTable(sFmt, "", sLine)
             .Paragraph = ""
             .Paragraph = _T(" [轉入金額合計:") & FormatFS(vTotAmt, gAmtFmt) & "] "
 
-            sPageOption = _T(" [轉入金額合計:") & FormatFS(vTotAmt, gAmtFmt) & "]"
-            frm.AddFGLine(sPageOption)
+            sLine = _T(" [轉入金額合計:") & FormatFS(vTotAmt, gAmtFmt) & "]"
+            frm.AddFGLine(sLine)
             .Columns = 1
             .EndDoc()
 
