@@ -10,7 +10,7 @@ Partial Public Class fmAP309
         Dim vFirstDate As String = ""
         Dim vLastDate As String = ""
 
-        Dim vrsAnnounce As FitsRS
+        Dim vrsProd As FitsRS
         Dim vrsMenuItem As FitsRS
 
         Dim vDateB As Object
@@ -22,7 +22,7 @@ Partial Public Class fmAP309
         Dim vPrice1Cap As Object
         Dim vPrice2Cap As Object
         Dim vPrice3Cap As Object
-        Dim vPrice3 As Object
+        Dim vGrandAmt As Object
 
         Dim vItemName As Object
         Dim vLine As Object
@@ -145,7 +145,7 @@ Partial Public Class fmAP309
 
             End If
 
-            vPrice3 = 0
+            vGrandAmt = 0
 
             vSQL = "select mi.TypeNo, mi.ItemNo, p.ItemName, Sum(p.odqty) as SumQty , sum(p.Price * p.odqty) as sumamt "
             vSQL = vSQL & " From Prodrpt p Left Join MenuItem mi "
@@ -160,11 +160,11 @@ Partial Public Class fmAP309
             vSQL = vSQL & " Order BY mi.TypeNo, mi.ItemNo, p.ItemName"
 
 
-            vrsAnnounce = goFC.Execute(vSQL)
+            vrsProd = goFC.Execute(vSQL)
 
-            While Not vrsAnnounce.EOF
+            While Not vrsProd.EOF
 
-                vTypeNo = vrsAnnounce("TypeNo") & ""
+                vTypeNo = vrsProd("TypeNo") & ""
 
                 ' Rows arrive sorted by TypeNo, so each change of TypeNo starts a new category
                 ' exactly once and closes the previous one.
@@ -219,9 +219,9 @@ Partial Public Class fmAP309
 
                 End If
 
-                vItemName = vrsAnnounce("ItemName") & ""
+                vItemName = vrsProd("ItemName") & ""
 
-                vQty = ValFS(vrsAnnounce("SumQty") & "")
+                vQty = ValFS(vrsProd("SumQty") & "")
 
                 ' The price is matched by item name within the current category, so a same-named
                 ' item in another category is not used.
@@ -243,9 +243,9 @@ Partial Public Class fmAP309
 
                 vTotQty = vTotQty + vQty
                 vTotAmt = vTotAmt + vAmt
-                ' vPrice3 is never reset per category, so it becomes the grand total printed at
+                ' vGrandAmt is never reset per category, so it becomes the grand total printed at
                 ' the end.
-                vPrice3 = vPrice3 + vAmt
+                vGrandAmt = vGrandAmt + vAmt
 
                 vLine = vItemName & "#"
 
@@ -265,7 +265,7 @@ Partial Public Class fmAP309
 
                 End If
 
-                vrsAnnounce.MoveNext()
+                vrsProd.MoveNext()
 
             End While
 
@@ -280,9 +280,9 @@ Partial Public Class fmAP309
 
             .Paragraph = ""
 
-            .Paragraph = _T(" [下架金額合計:") & FormatFS(vPrice3, gAmtFmt) & "] "
+            .Paragraph = _T(" [下架金額合計:") & FormatFS(vGrandAmt, gAmtFmt) & "] "
 
-            vLine = _T(" [下架金額合計:") & FormatFS(vPrice3, gAmtFmt) & "]"
+            vLine = _T(" [下架金額合計:") & FormatFS(vGrandAmt, gAmtFmt) & "]"
 
             vPrtDlg.AddFGLine(vLine)
 
@@ -322,7 +322,7 @@ ErrHandler:
         Dim vFirstDate As String = ""
         Dim vLastDate As String = ""
 
-        Dim vrsAnnounce As FitsRS
+        Dim vrsProd As FitsRS
 
         Dim vDateB As Object
         Dim VDateE As Object
@@ -409,14 +409,14 @@ ErrHandler:
             vSQL = vSQL & " GROUP By mi.kptype "
             vSQL = vSQL & " Order BY mi.kptype "
 
-            vrsAnnounce = goFC.Execute(vSQL)
+            vrsProd = goFC.Execute(vSQL)
 
-            While Not vrsAnnounce.EOF
+            While Not vrsProd.EOF
 
-                vKpType = vrsAnnounce("KPtype") & ""
+                vKpType = vrsProd("KPtype") & ""
                 ' Unlike the category report, this amount is the Prodrpt sum of price times
                 ' quantity, not the current menu price.
-                vAmt = ValFS(vrsAnnounce("SumAmt") & "")
+                vAmt = ValFS(vrsProd("SumAmt") & "")
 
                 vTotAmt = vTotAmt + vAmt
 
@@ -431,7 +431,7 @@ ErrHandler:
                 .AddTable(vFrmt, vHead, vLine, Drawing.Color.Yellow, , True)
 
 
-                vrsAnnounce.MoveNext()
+                vrsProd.MoveNext()
 
             End While
 
