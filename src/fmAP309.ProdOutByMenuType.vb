@@ -2,7 +2,7 @@ Partial Public Class fmAP309
     Inherits System.Windows.Forms.Form
 
     Private Sub cmdProdOutByMenuType_Click(sender As System.Object, e As System.EventArgs) Handles cmdProdOutByMenuType.Click
-        Dim vPrice1, vPrice2, vPrice3 As Object
+        Dim vPrice1Cap, vPrice2Cap, vPrice3Cap As Object
         Dim vSumAmt, vSumCnt, vTypeName, sLastTyp, vSumSumAmt As Object
         Dim sDate2, iQty, iAmt, sPrice1, sTypeNo, sItemName As Object
         Dim rb, rs2 As FitsRS
@@ -43,7 +43,7 @@ Partial Public Class fmAP309
         vw.fvProgID = App.EXEName & "_ProdOutByMenuType"
         vw.ResetPage(10)
 
-        Dim tunits, S1unit, S2unit
+        Dim sFmt, S1unit, S2unit
         With vw.vsp
             .MarginLeft = 500
             .MarginRight = 500
@@ -71,7 +71,7 @@ Partial Public Class fmAP309
                 .FontBold = False
                 ' There are four column widths, one for each header cell. The last three are
                 ' right-aligned.
-                tunits = "2500#>550#>570#>900;"
+                sFmt = "2500#>550#>570#>900;"
                 S1unit = _T("品  項#單價#數量#金額;")
                 vw.AddFGLine((S1unit))
             Else
@@ -88,7 +88,7 @@ Partial Public Class fmAP309
                 .FontBold = False
                 .Columns = 1
                 '---- AP52套用------------------
-                tunits = "2000#>550#>550#>750;"
+                sFmt = "2000#>550#>550#>750;"
                 S1unit = "品  項#單價#數量#金額;"
                 vw.AddFGLine((S1unit))
                 .TextAlign = 7
@@ -119,7 +119,7 @@ Partial Public Class fmAP309
                 If sTypeNo <> sLastTyp Then
                     If sLastTyp <> "" Then
                         S2unit = _T("類別") & ": " & vTypeName & _T("#合計#") & vSumCnt & "#" & FormatFS(vSumAmt, gAmtFmt)
-                        .AddTable(tunits, , S2unit)
+                        .AddTable(sFmt, , S2unit)
                         vw.AddFGLine((S2unit))
                         .Paragraph = ""     'Space
                     End If
@@ -131,17 +131,17 @@ Partial Public Class fmAP309
                     ' A TypeNo missing from MENUTYPE is labelled (取消).
                     If rs2.EOF Then
                         vTypeName = _T("(取消)")
-                        vPrice1 = ""
-                        vPrice2 = ""
-                        vPrice3 = ""
+                        vPrice1Cap = ""
+                        vPrice2Cap = ""
+                        vPrice3Cap = ""
                     Else
                         vTypeName = rs2("TypeName") & ""
-                        vPrice1 = rs2("Price1Cap") & ""
-                        vPrice2 = rs2("Price2Cap") & ""
-                        vPrice3 = rs2("Price3Cap") & ""
+                        vPrice1Cap = rs2("Price1Cap") & ""
+                        vPrice2Cap = rs2("Price2Cap") & ""
+                        vPrice3Cap = rs2("Price3Cap") & ""
                     End If
                     S1unit = _T("品項名稱#單價#數量#金額;")
-                    .AddTable(tunits, , S1unit)
+                    .AddTable(sFmt, , S1unit)
                     vw.AddFGLine((S1unit))
                     sLastTyp = sTypeNo
                 End If
@@ -170,7 +170,7 @@ Partial Public Class fmAP309
                 ' Zero-quantity items add nothing to the totals and get no printed line.
                 If iQty = 0 Then
                 Else
-                    .AddTable(tunits, S1unit, S2unit, , , True)
+                    .AddTable(sFmt, S1unit, S2unit, , , True)
                     vw.AddFGLine((S2unit))
                 End If
                 rb.MoveNext()
@@ -180,7 +180,7 @@ Partial Public Class fmAP309
             ' loop.
             S2unit = _T("類別") & ": " & vTypeName & _T("#合計#") & vSumCnt & "#" & FormatFS(ValFS(vSumAmt), gAmtFmt)
             vw.AddFGLine((S2unit))
-            .AddTable(tunits, , S2unit)
+            .AddTable(sFmt, , S2unit)
             .Paragraph = ""
             '*** Add 101.04.13:總計改到下面, 以免跟銷貨淨額混淆 ***
             .Paragraph = _T(" [轉出金額合計:") & FormatFS(vSumSumAmt, gAmtFmt) & "] "
