@@ -9,11 +9,11 @@ Partial Public Class fmAP309
         On Error GoTo ErrHandler
         Dim vDateB, vDateE, vCheckTime As Object
         Dim LoopRS, LoopRS2, CheckRS As FitsRS
-        Dim vRsp, vMsg As String
+        Dim vMinutes, vMsg As String
         Dim vCheckNo, vBillTime, vOrderDate, vOrderTime, vRemark, vReturnTime As Object
-        Dim vPrice As Object
+        Dim vAmt As Object
         Dim vOrderPID As Object
-        Dim vPfileName, vItemName, vUserName As Object
+        Dim vLine, vItemName, vUserName As Object
         Dim vQty As Object
         Dim vLastOrderDate, vLastCheckNo, vLastOrderPID As Object
         vDateB = txtDateB.Text
@@ -31,19 +31,19 @@ Partial Public Class fmAP309
             .CurrentY += 200
             .TextAlign = VSPrinter8Lib.TextAlignSettings.taJustMiddle
             .Paragraph = bmBase._T("統計期間", "") & " : " & vDateB & bmBase._T(" 至 ", "") & vDateE
-            vPfileName = bmBase._T("#統計期間:#", "") & vDateB & bmBase._T("#至#", "") & vDateE
-            frm.AddFGLine(vPfileName)
+            vLine = bmBase._T("#統計期間:#", "") & vDateB & bmBase._T("#至#", "") & vDateE
+            frm.AddFGLine(vLine)
 
             .Paragraph = bmBase._T("檢查間隔時間:", "") & " " & txtCheckTime.Text
             .CurrentY += 500
             .FontBold = False
             .FontSize = 10
-            Dim vBBCT, vTitle As String
+            Dim vFmt, vTitle As String
             ' There are ten columns, and each cell starts with an alignment mark followed by its
             ' width. Every title and row string must also split into ten fields on "#".
-            vBBCT = "^1200#<1400#^650#<1100#<2000#^650#>550#>650#<1200#<900;"
+            vFmt = "^1200#<1400#^650#<1100#<2000#^650#>550#>650#<1200#<900;"
             vTitle = bmBase._T(" 日期#帳單號#收款#桌次#項目名稱#時間#數量#金額#原因#點單人", "")
-            .AddTable(vBBCT, "", vTitle, "", Color.Yellow, True)
+            .AddTable(vFmt, "", vTitle, "", Color.Yellow, True)
             frm.AddFGLine(vTitle)
 
             '抓取退菜資料
@@ -87,8 +87,8 @@ Partial Public Class fmAP309
                         ' Whole minutes between first order and last return. For example, ordered
                         ' 12:05 and returned 12:40 gives 35, so the item is listed when the
                         ' interval is 30 and skipped when it is 40.
-                        vRsp = DateDiff("n", vOrderTime, vReturnTime)
-                        If vRsp < vCheckTime Then
+                        vMinutes = DateDiff("n", vOrderTime, vReturnTime)
+                        If vMinutes < vCheckTime Then
                             LoopRS.MoveNext()
                             Continue While
                         End If
@@ -105,7 +105,7 @@ Partial Public Class fmAP309
                 CheckRS = goFC.Execute(vSQL, 0)
                 While Not CheckRS.EOF
                     vQty = bmBase.ValFS(CheckRS("Qty") & "")
-                    vPrice = bmBase.ValFS(CheckRS("Amt") & "")
+                    vAmt = bmBase.ValFS(CheckRS("Amt") & "")
                     vOrderTime = CheckRS("FileDate") & ""
                     vRemark = CheckRS("Remark") & ""
                     vUserName = CheckRS("OrderUserID") & ""
@@ -124,32 +124,32 @@ Partial Public Class fmAP309
                     ' A date, check or table equal to the previous row's prints blank. Each column
                     ' is compared on its own, so the same table under a new check stays blank.
                     If vLastOrderDate = "" Or vLastOrderDate <> vOrderDate Then
-                        vPfileName = vOrderDate & "#"
+                        vLine = vOrderDate & "#"
                     Else
-                        vPfileName = "#"
+                        vLine = "#"
                     End If
                     If vLastCheckNo = "" Or vLastCheckNo <> vCheckNo Then
-                        vPfileName = vPfileName _
+                        vLine = vLine _
                                    & vCheckNo & "#" & vBillTime & "#"
                     Else
-                        vPfileName = vPfileName & "##"
+                        vLine = vLine & "##"
                     End If
                     If vLastOrderPID = "" Or vLastOrderPID <> vOrderPID Then
-                        vPfileName = vPfileName & vOrderPID & "#"
+                        vLine = vLine & vOrderPID & "#"
                     Else
-                        vPfileName = vPfileName & "#"
+                        vLine = vLine & "#"
                     End If
-                    vPfileName = vPfileName & vItemName & "#"
+                    vLine = vLine & vItemName & "#"
                     ' This shows each line's own time, not the first order time used in the
                     ' interval test.
-                    vPfileName = vPfileName & bmBase.FormatFS(vOrderTime, "HH:mm") & "#"
-                    vPfileName = vPfileName & vQty & "#"
-                    vPfileName = vPfileName & vPrice & "#"
-                    vPfileName = vPfileName & vRemark & "#"
-                    vPfileName = vPfileName & vUserName
+                    vLine = vLine & bmBase.FormatFS(vOrderTime, "HH:mm") & "#"
+                    vLine = vLine & vQty & "#"
+                    vLine = vLine & vAmt & "#"
+                    vLine = vLine & vRemark & "#"
+                    vLine = vLine & vUserName
 
-                    .AddTable(vBBCT, vTitle, vPfileName, Color.Yellow, "", True)
-                    frm.AddFGLine(vPfileName)
+                    .AddTable(vFmt, vTitle, vLine, Color.Yellow, "", True)
+                    frm.AddFGLine(vLine)
                     vLastOrderPID = vOrderPID
                     vLastOrderDate = vOrderDate
                     vLastCheckNo = vCheckNo
