@@ -14,13 +14,13 @@ Partial Public Class fmAP309
         Dim rs2 As FitsRS
         Dim MsgTxt As String = ""
         Dim LogTxt As String = ""
-        Dim sSatetime As Object
-        Dim sEtatetime As Object
+        Dim vDateB As Object
+        Dim vDateE As Object
         Dim SDate As Object
         Dim EDate As Object
         Dim Sql As Object
         Dim strsum As Object
-        Dim strsum2 As Object
+        Dim QtyT As Object
         Dim AmtT As Object
         Dim AmtT2 As Object
         Dim Price As Object
@@ -39,10 +39,10 @@ Partial Public Class fmAP309
         Dim Price2Cap As Object
         Dim Price3Cap As Object
 
-        sSatetime = txtDateB.Text
-        sEtatetime = txtDateE.Text
+        vDateB = txtDateB.Text
+        vDateE = txtDateE.Text
 
-        SDate = bmBase.CVDate(sSatetime)
+        SDate = bmBase.CVDate(vDateB)
 
         Cursor = System.Windows.Forms.Cursors.WaitCursor
         DoEvents()
@@ -89,8 +89,8 @@ Partial Public Class fmAP309
                 .Paragraph = bmBase._T("店名") & ": " & gStoreID '增加列印店號店名
                 strsum = (bmBase._T("店名") & ": " & gStoreID)
                 frm.AddFGLine(strsum)
-                .Paragraph = bmBase._T("期間") & ": " & sSatetime & "-" & sEtatetime
-                strsum = bmBase._T("期間") & ": " & sSatetime & "-" & sEtatetime
+                .Paragraph = bmBase._T("期間") & ": " & vDateB & "-" & vDateE
+                strsum = bmBase._T("期間") & ": " & vDateB & "-" & vDateE
                 frm.AddFGLine(strsum)
 
                 .FontSize = 10
@@ -109,8 +109,8 @@ Partial Public Class fmAP309
                 .FontBold = True
                 .Paragraph = bmBase._T("類別不良統計表")
                 .Paragraph = bmBase._T("店名") & ": " & gStoreID
-                .Paragraph = bmBase._T("期間") & ": " & sSatetime
-                .Paragraph = Space(7) & "- " & sEtatetime
+                .Paragraph = bmBase._T("期間") & ": " & vDateB
+                .Paragraph = Space(7) & "- " & vDateE
                 .FontSize = 9
                 .FontBold = False
                 .Columns = 1
@@ -131,8 +131,8 @@ Partial Public Class fmAP309
             vSQL = vSQL & "   ON ( p.ItemName = mi.ItemName ) "
             ' Both ends of the range are inclusive, and the dates come straight from the text
             ' boxes.
-            vSQL = vSQL & " where opDate >= " & goFC.QuotDate(sSatetime)
-            vSQL = vSQL & "   AND opDate <= " & goFC.QuotDate(sEtatetime)
+            vSQL = vSQL & " where opDate >= " & goFC.QuotDate(vDateB)
+            vSQL = vSQL & "   AND opDate <= " & goFC.QuotDate(vDateE)
             vSQL = vSQL & "   AND ( mi.KPType is NULL or mi.KPType <> 'NI' )"
             vSQL = vSQL & "   AND p.pricetype = '4' "
             vSQL = vSQL & "   AND ( mi.ItemType is NULL or mi.ItemType <> 'NI' )"
@@ -145,7 +145,7 @@ Partial Public Class fmAP309
                 ' compares equal to "", so no subtotal is printed before the first group.
                 If TypeNo <> TypeNoOld Then
                     If TypeNoOld <> "" Then
-                        strsum = bmBase._T("類別") & ": " & TypeName & bmBase._T("#合計#") & Strsum2 & "#"
+                        strsum = bmBase._T("類別") & ": " & TypeName & bmBase._T("#合計#") & QtyT & "#"
                         strsum = strsum & bmBase.FormatFS(AmtT, bmBase.gAmtFmt)
                         .AddTable(PrtTable, "", strsum)
                         frm.AddFGLine(strsum)
@@ -154,7 +154,7 @@ Partial Public Class fmAP309
 
                     ' Per-type quantity and amount restart here. AmtT2 keeps running across all
                     ' types.
-                    strsum2 = 0
+                    QtyT = 0
                     AmtT = 0
                     vSQL = "Select * FROM MENUTYPE"
                     vSQL = vSQL & " WHERE TypeNo = " & bmBase.ValFS(TypeNo)
@@ -196,7 +196,7 @@ Partial Public Class fmAP309
                 ' The amount is price times summed quantity. For example, a price of 35 with a
                 ' quantity of 4 gives 140.
                 SubAmt = bmBase.ValFS(SubPrice) * SngQty
-                Strsum2 = Strsum2 + SngQty
+                QtyT = QtyT + SngQty
                 AmtT = AmtT + SubAmt
                 AmtT2 = AmtT2 + SubAmt
                 strsum = strItem & "#"
@@ -212,7 +212,7 @@ Partial Public Class fmAP309
                 rs.MoveNext()
             Loop
             'Print Last Total
-            strsum = bmBase._T("類別") & ": " & TypeName & bmBase._T("#合計#") & Strsum2 & "#" & bmBase.FormatFS(bmBase.ValFS(AmtT), bmBase.gAmtFmt)
+            strsum = bmBase._T("類別") & ": " & TypeName & bmBase._T("#合計#") & QtyT & "#" & bmBase.FormatFS(bmBase.ValFS(AmtT), bmBase.gAmtFmt)
             frm.AddFGLine(strsum)
             .AddTable(PrtTable, "", strsum)
             .Paragraph = ""
@@ -256,8 +256,8 @@ ErrHand:
         Dim rs As FitsRS
         Dim LogTxt As String = ""
         Dim MsgTxt As String = ""
-        Dim sSatetime As Object
-        Dim sEtatetime As Object
+        Dim vDateB As Object
+        Dim vDateE As Object
         Dim SDate As Object
         Dim EDate As Object
         Dim sPrinter As Object
@@ -269,7 +269,6 @@ ErrHand:
         Dim Strsum2 As Object
         Dim strTitle As Object
         Dim repstring As Object
-        Dim totalqty As Object
 
         Dim DataO As Object
         Dim Price As Object
@@ -288,8 +287,8 @@ ErrHand:
         Dim BDescp As Object
 
 
-        sSatetime = txtDateB.Text
-        sEtatetime = txtDateE.Text
+        vDateB = txtDateB.Text
+        vDateE = txtDateE.Text
 
 
         frm = New frmVSPBlank
@@ -324,7 +323,7 @@ ErrHand:
             .FontBold = False
             .TextAlign = CType(6, VSPrinter8Lib.TextAlignSettings)
 
-            .Paragraph = bmBase._T("統計期間") & ": " & sSatetime & bmBase._T(" 至 ") & sEtatetime
+            .Paragraph = bmBase._T("統計期間") & ": " & vDateB & bmBase._T(" 至 ") & vDateE
             .CurrentY = .CurrentY + 150
             .LineSpacing = 120
             .SpaceBefore = 50
@@ -339,8 +338,8 @@ ErrHand:
             vSQL = "select mi.kptype , Sum(p.qty) as SumQty , Sum(p.amt) as sumAmt  "
             vSQL = vSQL & " From Prodi p Left Join MenuItem mi "
             vSQL = vSQL & "   ON ( p.ItemName = mi.ItemName ) "
-            vSQL = vSQL & " where p.OPDate >= " & goFC.QuotDate(sSatetime)
-            vSQL = vSQL & "   AND p.OPDate <= " & goFC.QuotDate(sEtatetime)
+            vSQL = vSQL & " where p.OPDate >= " & goFC.QuotDate(vDateB)
+            vSQL = vSQL & "   AND p.OPDate <= " & goFC.QuotDate(vDateE)
             vSQL = vSQL & "   AND ( mi.KPType is NULL or mi.KPType <> 'NI' )"
             vSQL = vSQL & "   AND ( mi.ItemType is NULL or mi.ItemType <> 'NI' )"
             vSQL = vSQL & "   AND p.pricetype = '4'  "
@@ -352,9 +351,9 @@ ErrHand:
             Do Until rs.EOF
                 sDishType = rs("KPtype") & ""
                 SubAmt = bmBase.ValFS(rs("SumAmt") & "")
-                ' totalqty starts as Nothing, which late binding treats as zero on the first
+                ' AmtT starts as Nothing, which late binding treats as zero on the first
                 ' addition. It sums amounts, not quantities.
-                totalqty = totalqty + SubAmt
+                AmtT = AmtT + SubAmt
                 ' When no description is found for the code, the row is labelled with the code
                 ' plus a kitchen suffix.
                 If Not bmADODB.GetCodeDscp("KPTYPE", CStr(sDishType), strdish, "", Nothing) Then
@@ -371,7 +370,7 @@ ErrHand:
             'Print Last Total
             strsum = bmBase._T("合計:") & "#"
             strsum = strsum & "" & "#"
-            strsum = strsum & bmBase.FormatFS(bmBase.ValFS(totalqty), bmBase.gAmtFmt) & ";"
+            strsum = strsum & bmBase.FormatFS(bmBase.ValFS(AmtT), bmBase.gAmtFmt) & ";"
             .AddTable(PrtTable, strTitle, strsum, Color.Yellow, "", True)
             .CurrentY = .CurrentY + 200
             .EndDoc()
