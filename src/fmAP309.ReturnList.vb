@@ -160,7 +160,7 @@ EEEE: '錯誤處理
     Private Sub cmdProdIOlist_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdProdIOlist.Click
         On Error GoTo EEEE
         Dim frm As frmVSPBlank, rs As FitsRS, rs2 As FitsRS
-        Dim vTmp, vTmpB As Object
+        Dim vTmp, vPrinter As Object
         Dim vDateB, vDateE, vDate, vItem As Object
         Dim vOPQty, vOPPC, vOPRM, vOPDate As Object
         Dim vDetailFormat As Object
@@ -174,16 +174,16 @@ EEEE: '錯誤處理
 
         ' The saved printer is applied first and the text box second, so a printer typed in the
         ' box wins. Each is used only if installed. Otherwise the form's default device stays.
-        vTmpB = GetSetting("AP7", "KP", "CPrinter", "")
-        If vTmpB <> "" Then
-            If frm.IsPrinterInstalled(vTmpB) = True Then '偵測印表機
-                frm.vsp.Device = vTmpB
+        vPrinter = GetSetting("AP7", "KP", "CPrinter", "")
+        If vPrinter <> "" Then
+            If frm.IsPrinterInstalled(vPrinter) = True Then '偵測印表機
+                frm.vsp.Device = vPrinter
             End If
         End If
         If txtPrinter.Text <> "" Then
-            vTmpB = txtPrinter.Text()
-            If frm.IsPrinterInstalled(vTmpB) = True Then '偵測印表機
-                frm.vsp.Device = vTmpB
+            vPrinter = txtPrinter.Text()
+            If frm.IsPrinterInstalled(vPrinter) = True Then '偵測印表機
+                frm.vsp.Device = vPrinter
             End If
         End If
 
