@@ -120,7 +120,7 @@ Partial Public Class fmAP309
                 strTitle = bmBase._T("品  項#單價#數量#金額;")
                 frm.AddFGLine(strTitle)
 
-                .TextAlign = CType(7, VSPrinter8Lib.TextAlignSettings)
+                .TextAlign = VSPrinter8Lib.TextAlignSettings.taRightBottom
             End If
             AmtT2 = 0
 
@@ -315,13 +315,13 @@ ErrHand:
 
             .FontSize = 12
             .FontBold = True
-            .TextAlign = CType(7, VSPrinter8Lib.TextAlignSettings)
+            .TextAlign = VSPrinter8Lib.TextAlignSettings.taRightBottom
             .Paragraph = bmBase._T("部門不良統計表")
             .Paragraph = bmBase._T("店名") & ": " & gStoreID '增加列印店號店名
             .CurrentY = .CurrentY + 150
             .FontSize = 9
             .FontBold = False
-            .TextAlign = CType(6, VSPrinter8Lib.TextAlignSettings)
+            .TextAlign = VSPrinter8Lib.TextAlignSettings.taLeftBottom
 
             .Paragraph = bmBase._T("統計期間") & ": " & vDateB & bmBase._T(" 至 ") & vDateE
             .CurrentY = .CurrentY + 150
