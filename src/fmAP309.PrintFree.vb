@@ -11,11 +11,11 @@ Partial Public Class fmAP309
 
         Dim mrs As FitsRS
         Dim mStr As String = ""
-        Dim vP As String = ""
-        Dim fBcode As String
+        Dim vKPort As String = ""
+        Dim fTblName As String
         Dim fDateB As Object = txtDateB.Text
         Dim fDateE As Object = txtDateE.Text
-        Dim fCol, fColTB, fColUT, fColP, mPrice, mAmt, mstrs, vItemCatID, fColItem, vDelMark
+        Dim fCol, fColTB, fColUT, fColP, mQty, mAmt, mQtys, vPriceCap, fColItem, vDelMark
         Dim mS1, mS2, mAmts, fColTime, fColU
 
         Dim fr As New frmPrint
@@ -60,28 +60,28 @@ Partial Public Class fmAP309
             .AddTable(mStr, , mS1, , Color.Yellow)
             fr.AddFGLine(mS1)
             fCol = 0
-            mstrs = 0
+            mQtys = 0
             mAmts = 0
             Do While Not mrs.EOF
                 fCol = fCol + 1
                 fColTB = mrs("OrderDate") & ""
                 fColP = mrs("RefCheckNo") & ""
-                vItemCatID = mrs("PriceCap") & ""
+                vPriceCap = mrs("PriceCap") & ""
                 fColItem = mrs("ItemName") & ""
-                fBcode = mrs("tblName") & ""
-                mPrice = ValFS(mrs("Qty") & "")
+                fTblName = mrs("tblName") & ""
+                mQty = ValFS(mrs("Qty") & "")
                 mAmt = ValFS(mrs("Amt") & "")
                 fColUT = mrs("OrderUserID") & ""
                 fColTime = mrs("ordertime") & ""
                 fColU = mrs("Remark") & ""
-                vP = mrs("KPort") & ""
+                vKPort = mrs("KPort") & ""
                 vDelMark = mrs("DelMark") & ""
-                ' mPrice holds the quantity, not the price. A negative value marks a returned
+                ' mQty holds the quantity, not the price. A negative value marks a returned
                 ' item.
-                If mPrice < 0 Then
+                If mQty < 0 Then
                     fColU = _T("退") & ":" & fColU
-                    If vP = _T("補單") Then
-                        fColU = fColU & "-" & vP
+                    If vKPort = _T("補單") Then
+                        fColU = fColU & "-" & vKPort
                     End If
                 Else
                     ' When the FREETYPE lookup for DelMark returns False, the remark gets the
@@ -93,18 +93,18 @@ Partial Public Class fmAP309
                         fColU = fColU & _T("/退:") & vDelMark
                     End If
                 End If
-                mstrs += mPrice
+                mQtys += mQty
                 mAmts += mAmt
                 mS2 = ""
                 mS2 = mS2 & FormatFS(fColTB, "MM-DD") & "#"
                 mS2 = mS2 & fColTime & "#"
-                If vItemCatID <> "" Then
-                    fColItem = fColItem & "-" & vItemCatID
+                If vPriceCap <> "" Then
+                    fColItem = fColItem & "-" & vPriceCap
                 End If
                 mS2 = mS2 & fColItem & "#"
                 mS2 = mS2 & fColP & "#"
-                mS2 = mS2 & fBcode & "#"
-                mS2 = mS2 & mPrice & "#"
+                mS2 = mS2 & fTblName & "#"
+                mS2 = mS2 & mQty & "#"
                 mS2 = mS2 & fColUT & "#"
                 mS2 = mS2 & fColU & ";"
 
@@ -133,8 +133,8 @@ ErrorHandler:
         Dim fDateB As Date = CVDate(txtDateB.Text)
         Dim fDateE As Date = CVDate(txtDateE.Text)
         Dim fCol0, fCol, mS2 As Object
-        Dim fColDate, fColDscp, fColQty, fColAmt, mAmt1, mAmt2 As Object
-        Dim mAmt1_60 As Object
+        Dim fColDate, fColDscp, fColQty, fColAmt, mDayQty, mAmt2 As Object
+        Dim mAmtTotal As Object
 
         Dim fr As New frmPrint
         fr.ResetPage(20)
@@ -183,9 +183,9 @@ ErrorHandler:
             fglist.AddItem(Mid(fCol, 1, Len(fCol) - 1))
             fr.AddFGLine(mS2)
             fCol0 = 0
-            mAmt1 = 0
+            mDayQty = 0
             mAmt2 = 0
-            mAmt1_60 = 0
+            mAmtTotal = 0
             Do While Not mrs.EOF
                 ' 小計
                 If fCol0 > 0 And Not (CVDate(fColDate) = CDate(mrs("OrderDate"))) Then
@@ -194,13 +194,13 @@ ErrorHandler:
                     fCol = ""
                     fCol = fCol & "#"
                     fCol = fCol & _T("          合計") & ":" & "#"
-                    fCol = fCol & mAmt1 & "#"
+                    fCol = fCol & mDayQty & "#"
                     fCol = fCol & mAmt2 & ";"
                     .AddTable(mStr, mS2, fCol, Color.Yellow, Color.Yellow, True)
                     fglist.AddItem(Mid(fCol, 1, Len(fCol) - 1))
                     fr.AddFGLine(fCol)
 
-                    mAmt1 = 0
+                    mDayQty = 0
                     mAmt2 = 0
                 End If
                 fCol0 = fCol0 + 1
@@ -212,12 +212,12 @@ ErrorHandler:
                 fColQty = ValFS(mrs("SumQty") & "")
                 fColAmt = ValFS(mrs("SumAmt") & "")
 
-                ' mAmt1 is the day's quantity subtotal and mAmt2 the day's amount subtotal. Both
+                ' mDayQty is the day's quantity subtotal and mAmt2 the day's amount subtotal. Both
                 ' are cleared at each date change.
-                mAmt1 = mAmt1 + fColQty
+                mDayQty = mDayQty + fColQty
                 mAmt2 = mAmt2 + fColAmt
                 ' The grand total is never reset, so it sums every day in the range.
-                mAmt1_60 = mAmt1_60 + fColAmt
+                mAmtTotal = mAmtTotal + fColAmt
                 fCol = ""
                 fCol = fCol & fColDate & "#"
                 fCol = fCol & fColDscp & "#"
@@ -235,7 +235,7 @@ ErrorHandler:
             ' rows were returned.
             fCol = fCol & "#"
             fCol = fCol & _T("         小計") & ":" & "#"
-            fCol = fCol & mAmt1 & "#"
+            fCol = fCol & mDayQty & "#"
             fCol = fCol & mAmt2 & ";"
             .AddTable(mStr, mS2, fCol, , , True)
             fglist.AddItem(Mid(fCol, 1, Len(fCol) - 1))
@@ -244,7 +244,7 @@ ErrorHandler:
             .Paragraph = ""
             .FontBold = True
             .FontSize = 14
-            fCol = _T("# 招待金額總合計:#") & FormatFS(mAmt1_60, "#,##0")
+            fCol = _T("# 招待金額總合計:#") & FormatFS(mAmtTotal, "#,##0")
             fglist.AddItem(fCol)
             fr.AddFGLine(fCol)
 
