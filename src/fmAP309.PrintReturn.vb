@@ -9,7 +9,7 @@ Partial Public Class fmAP309
         Dim oPrt As frmPrint
         Dim rs As FitsRS
         Dim lsSQL As String = ""
-        Dim tmp As String = ""
+        Dim tItemName As String = ""
         Dim tDateB As Object = txtDateB.Text
         Dim tDateE As Object = txtDateE.Text
 
@@ -40,7 +40,7 @@ Partial Public Class fmAP309
             .StartDoc()
             '表頭
             .CurrentY = .CurrentY + 200
-            .TextAlign = 7 '文字置中
+            .TextAlign = VSPrinter8Lib.TextAlignSettings.taRightBottom '文字置中
             .Paragraph = _T("統計期間") & ": " & tDateB & _T(" 至 ") & tDateE
             oPrt.AddFGLine(_T("統計期間") & ": " & tDateB & _T(" 至 ") & tDateE)
             lsSQL = _T("#統計期間:#") & tDateB & _T("#至#") & tDateE
@@ -82,7 +82,7 @@ Partial Public Class fmAP309
                     tSumAmt = 0
                 End If
                 nt = nt + 1
-                tmp = rs("ItemName") & ""
+                tItemName = rs("ItemName") & ""
                 lsOrderDate = rs("OrderDate")
                 Dim tQty As Object = ValFS(rs("SumQty") & "")
                 Dim tAmt As Object = ValFS(rs("SumAmt") & "")
@@ -91,7 +91,7 @@ Partial Public Class fmAP309
 
                 lsSQL = ""
                 lsSQL &= lsOrderDate & "#"
-                lsSQL &= tmp & "#"
+                lsSQL &= tItemName & "#"
                 lsSQL &= tQty & "#"
                 lsSQL &= tAmt & ";"
 
@@ -130,7 +130,6 @@ ErrorHandler:
         Dim oPrt As frmPrint
         Dim rs, rsCheck As FitsRS
         Dim lsSQL As String = ""
-        Dim tmp As String = ""
         Dim tCheckAmt2 As Object
         Dim tDateB As Date = CVDate(txtDateB.Text)
         Dim tDateE As Date = CVDate(txtDateE.Text)
@@ -185,7 +184,7 @@ ErrorHandler:
             .StartDoc()
             '表頭
             .CurrentY = .CurrentY + 200
-            .TextAlign = 7 '文字置中
+            .TextAlign = VSPrinter8Lib.TextAlignSettings.taRightBottom '文字置中
             .Paragraph = _T("營業期間") & ": " & FormatFS(tDateB, gCalendar) & _T(" 至 ") & FormatFS(tDateE, gCalendar)
             ' The leading "#" shifts the label into the second grid column, which is why this row
             ' differs from the printed paragraph.
@@ -209,7 +208,7 @@ ErrorHandler:
             Dim tUserID As Object
             Dim tRemark As Object
             Dim tDelMark As Object
-            Dim tRestCode As Object
+            Dim tTblName As Object
             Dim tOrderTime As Object
             Dim tSumQty As Object
             Dim tSumAmt As Object
@@ -227,7 +226,7 @@ ErrorHandler:
                 tOrderDate = FormatFS(tOrderDate, gCalendar)
                 tRefCheckNo = rs("RefCheckNo") & ""
                 tItemName = rs("ItemName") & ""
-                tRestCode = rs("tblName") & ""
+                tTblName = rs("tblName") & ""
                 tPrice = ValFS(rs("Price") & "")
                 tQty = ValFS(rs("Qty") & "")
                 ' The stored Amt is 0 for these rows, so the value is rebuilt from price. For
@@ -258,7 +257,7 @@ ErrorHandler:
                 lsSQL &= LeftFS(tOrderTime, 5) & "#"
                 lsSQL &= tItemName & "#"
                 lsSQL &= tRefCheckNo & "#"
-                lsSQL &= tRestCode & "#"
+                lsSQL &= tTblName & "#"
                 lsSQL &= tCheckAmt2 & "#"
                 lsSQL &= tQty & "#"
                 lsSQL &= tAmt & "#"
