@@ -6,7 +6,7 @@ Partial Public Class fmAP309
         ' Any error goes to ErrHand, which reports it and leaves without showing the preview.
         On Error GoTo ErrHand
         Dim oRs As FitsRS
-        Dim o As frmPrint
+        Dim frm As frmPrint
         Dim vDateB, vDateE As Object
         Dim vItemName As Object
         Dim vItem As Object
@@ -20,7 +20,7 @@ Partial Public Class fmAP309
         Dim vKPort As Object
         Dim vOrderDate As Object
         Dim vRefCheckNO As Object
-        Dim vRQty, vRAmt, vRNetAmt As Object
+        Dim vRowCount, vSumQty, vSumAmt As Object
         Dim vTmp As String = ""
         Dim mData As Object
         Dim i As Integer
@@ -32,14 +32,14 @@ Partial Public Class fmAP309
         vDateB = txtDateB.Text
         vDateE = txtDateE.Text
 
-        o = New frmPrint
-        o.ResetPage(15)
-        o.fvHeader = _T("單品退菜明細表_", "") & FormatFS(vDateE, "yyyyMMdd")
-        o.fvProgID = App.EXEName & "R1"
+        frm = New frmPrint
+        frm.ResetPage(15)
+        frm.fvHeader = _T("單品退菜明細表_", "") & FormatFS(vDateE, "yyyyMMdd")
+        frm.fvProgID = App.EXEName & "R1"
         ' '#' separates cells and ';' ends a row in every mData string; the grid gets the same
         ' separators so both views split rows identically.
-        o.vsp.TableSep = "#;"
-        fglist.ClipSeparators = o.vsp.TableSep
+        frm.vsp.TableSep = "#;"
+        fglist.ClipSeparators = frm.vsp.TableSep
 
         fglist.Rows = 0
 
@@ -81,12 +81,12 @@ Partial Public Class fmAP309
         If oRs.EOF = False Then
         End If
 
-        With o.vsp
+        With frm.vsp
             .StartDoc()
             .CurrentY += 200
-            .TextAlign = CType(7, VSPrinter8Lib.TextAlignSettings)
+            .TextAlign = VSPrinter8Lib.TextAlignSettings.taRightBottom
             .Paragraph = _T("統計期間", "") & ": " & vDateB & _T(" 至 ", "") & vDateE
-            o.AddFGLine(_T("統計期間", "") & ": " & vDateB & _T(" 至 ", "") & vDateE)
+            frm.AddFGLine(_T("統計期間", "") & ": " & vDateB & _T(" 至 ", "") & vDateE)
             mData = _T("#統計期間:#", "") & vDateB & _T("#至#", "") & vDateE
             fglist.AddItem(mData)
             .CurrentY += 500
@@ -98,17 +98,17 @@ Partial Public Class fmAP309
             mTableW = "^1350#^1050#<800#<2100#>650#>850#>950#<1300#<1300;"
             mTitleS = "營業日期#時間#桌號#項目名稱#數量#金額#退菜人#說明#單號;"
             .AddTable(mTableW, "", mTitleS, "", Color.Yellow, True)
-            o.AddFGLine(mTitleS)
+            frm.AddFGLine(mTitleS)
             mData = mTitleS
             ' The trailing ';' is cut off so the grid receives just the '#'-separated cells of one
             ' row.
             fglist.AddItem(Mid(mData, 1, Len(mData) - 1))
 
-            vRQty = 0
-            vRAmt = 0
-            vRNetAmt = 0
+            vRowCount = 0
+            vSumQty = 0
+            vSumAmt = 0
             Do While oRs.EOF = False
-                vRQty = vRQty + 1
+                vRowCount = vRowCount + 1
                 vOrderDate = oRs("OrderDate") & ""
                 vRefCheckNO = oRs("RefCheckNo") & ""
                 vItem = oRs("ItemName") & ""
@@ -126,9 +126,9 @@ Partial Public Class fmAP309
                 Else
                     vOrderRemark = vOrderRemark
                 End If
-                ' vRAmt totals quantity and vRNetAmt totals amount; these feed the totals row.
-                vRAmt = vRAmt + vQty
-                vRNetAmt = vRNetAmt + vAmt
+                ' vSumQty totals quantity and vSumAmt totals amount; these feed the totals row.
+                vSumQty = vSumQty + vQty
+                vSumAmt = vSumAmt + vAmt
                 mData = ""
                 mData = mData & FormatFS(vOrderDate, "YYYY/MM/DD") & "#"
                 mData = mData & vOrderDateTime & "#"
@@ -140,7 +140,7 @@ Partial Public Class fmAP309
                 mData = mData & vOrderRemark & "#"
                 mData = mData & vRefCheckNO & ";"
                 .AddTable(mTableW, mTitleS, mData, Color.Yellow, "", True)
-                o.AddFGLine(mData)
+                frm.AddFGLine(mData)
                 fglist.AddItem(Mid(mData, 1, Len(mData) - 1))
                 oRs.MoveNext()
             Loop
@@ -150,26 +150,26 @@ Partial Public Class fmAP309
                 ' The three leading '#' put the label under the item-name column, so the quantity
                 ' and amount totals fall under their own columns.
                 mData = mData & _T("###合計:", "") & "#"
-                mData = mData & vRAmt & "#"
-                mData = mData & vRNetAmt & "##;"
+                mData = mData & vSumQty & "#"
+                mData = mData & vSumAmt & "##;"
                 .AddTable(mTableW, mTitleS, mData, Color.Yellow, "", True)
-                o.AddFGLine(mData)
+                frm.AddFGLine(mData)
                 fglist.AddItem(Mid(mData, 1, Len(mData) - 1))
 
             Else
                 mData = ""
                 mData = mData & _T("###合計:", "") & "#"
-                mData = mData & vRAmt & "#"
-                mData = mData & vRNetAmt & "##;"
+                mData = mData & vSumQty & "#"
+                mData = mData & vSumAmt & "##;"
                 .AddTable(mTableW, mTitleS, mData, Color.Yellow, "", True)
-                o.AddFGLine(mData)
+                frm.AddFGLine(mData)
                 fglist.AddItem(Mid(mData, 1, Len(mData) - 1))
             End If
 
         End With
 
-        o.vsp.EndDoc()
-        o.ShowDialog()
+        frm.vsp.EndDoc()
+        frm.ShowDialog()
 
 ExitProc:
         On Error Resume Next
