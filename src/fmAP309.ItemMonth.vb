@@ -6,7 +6,6 @@ Partial Public Class fmAP309
 
     Private Sub cmdPrintItemMonth_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrintItemMonth.Click
         On Error GoTo ErrHandle
-        Dim vsSQL As String = ""
         Dim vbMsg As String = ""
         Dim fP As frmPrint
         Dim adoT As FitsRS
@@ -110,7 +109,7 @@ Partial Public Class fmAP309
             If iCntDays > 15 Then .Orientation = OrientationSettings.orLandscape Else .Orientation = OrientationSettings.orPortrait
             .StartDoc()
             .FontName = "Tahoma"
-            .TextAlign = 6
+            .TextAlign = TextAlignSettings.taLeftBottom
             .FontSize = 12
             Value = _T("統計期間", "") & ": " & bmBase.FormatFS(BDate, bmBase.gCalendar) & _T(" 至 ", "") & bmBase.FormatFS(EDate, bmBase.gCalendar)
             .Paragraph = Value
@@ -128,7 +127,7 @@ Partial Public Class fmAP309
             vPrtTitle = vPrtTitle & _T("#總數#總金額", "")
             vColFmt = vColFmt & "#>500#>700;"
             .FontSize = 8
-            .TextAlign = 7
+            .TextAlign = TextAlignSettings.taRightBottom
             .AddTable(vColFmt, "", vPrtTitle, "", Color.Yellow, True)
             fP.AddFGLine(vPrtTitle)
             '列印表頭
