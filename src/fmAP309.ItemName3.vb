@@ -5,7 +5,7 @@ Partial Public Class fmAP309
 
         On Error GoTo ErrHandler
 
-        Dim vSum, vWidth
+        Dim vHeader, vWidth
         Dim vReportStatus As String = ""
 
         Dim vtitle
@@ -18,6 +18,8 @@ Partial Public Class fmAP309
         Dim vNo
 
         Dim vCurrDate As Object
+        Dim vItemName As Object
+        Dim vTypeNo As Object
         Dim vCurrDate1 As Object
 
         ' 20141010 預設值給String
@@ -32,8 +34,9 @@ Partial Public Class fmAP309
         Dim vTotColIdx As Integer
         Dim vPriceColIdx As Integer
         Dim vAmtColIdx As Integer
-        Dim vQuotDate
+        Dim vPrice
         Dim vTotPrice
+        Dim vTypeRow
         Dim vTotQty
         Dim vAmt
         Dim vQty
@@ -108,9 +111,9 @@ Partial Public Class fmAP309
         vNo = -1
         Do While Not rsA106.EOF
 
-            vCurrDate = ValFS(rsA106("TypeNo") & "")
-            If vNo = -1 Then vNo = vCurrDate
-            If vNo <> vCurrDate Then
+            vTypeNo = ValFS(rsA106("TypeNo") & "")
+            If vNo = -1 Then vNo = vTypeNo
+            If vNo <> vTypeNo Then
 
                 vSQL = "Select TypeName from MenuType "
                 vSQL = vSQL & " Where TypeNo = " & vNo
@@ -129,14 +132,14 @@ Partial Public Class fmAP309
                 ' "TYPE" marks subtotal rows, so the per-item pass skips them and the summing pass
                 ' adds into them.
                 fglist.RowData(fglist.Rows - 1) = "TYPE"
-                vNo = vCurrDate
+                vNo = vTypeNo
 
 
             End If
 
-            vCurrDate = rsA106("ItemName") & ""
-            vQuotDate = ValFS(rsA106("Price1") & "")
-            fglist.AddItem(vCurrDate)    'titlename
+            vItemName = rsA106("ItemName") & ""
+            vPrice = ValFS(rsA106("Price1") & "")
+            fglist.AddItem(vItemName)    'titlename
 
             rsA106.MoveNext()
         Loop
@@ -162,21 +165,21 @@ Partial Public Class fmAP309
         For i = 1 To fglist.Rows - 1    '品項
             vTotPrice = 0
 
-            vCurrDate = fglist(i, 0)
-            vReportStatus = _T("計算品項") & ":" & vCurrDate
+            vItemName = fglist(i, 0)
+            vReportStatus = _T("計算品項") & ":" & vItemName
             lblMsg.Text = vReportStatus
             DoEvents()
 
-            vQuotDate = 0
+            vPrice = 0
             If fglist.RowData(i) = "TYPE" Then Continue For
 
             vSQL = ""
             vSQL = vSQL & " Select price1 from menuitem "
-            vSQL = vSQL & " where itemname  = " & QuotStr(vCurrDate)
+            vSQL = vSQL & " where itemname  = " & QuotStr(vItemName)
             rsA106 = goFC.Execute(vSQL)
             ' Price is read by item name alone. With duplicate names, it comes from whichever row
             ' the query returns first.
-            vQuotDate = rsA106("Price1") & ""
+            vPrice = rsA106("Price1") & ""
 
 
             vSQL = ""
@@ -184,7 +187,7 @@ Partial Public Class fmAP309
             vSQL = vSQL & " where orderdate >= " & goFC.QuotDate(vBQuotDate)
             vSQL = vSQL & " and orderdate <= " & goFC.QuotDate(vEQuotDate)
 
-            vSQL = vSQL & " and itemname  = " & QuotStr(vCurrDate)
+            vSQL = vSQL & " and itemname  = " & QuotStr(vItemName)
             rsA106 = goFC.Execute(vSQL)
             ' The quantity total comes from one query over the whole period, not from adding up
             ' the day columns.
@@ -198,7 +201,7 @@ Partial Public Class fmAP309
                 vSQL = vSQL & "Select sum(amt) as sumAmt  , sum(qty) as sumQty from orderi "
                 vSQL = vSQL & " where orderdate = " & goFC.QuotDate(vCurrDate1)
 
-                vSQL = vSQL & " and itemname  = " & QuotStr(vCurrDate)
+                vSQL = vSQL & " and itemname  = " & QuotStr(vItemName)
                 rsA106 = goFC.Execute(vSQL)
                 vAmt = ValFS(rsA106("SumAmt") & "")
                 vQty = ValFS(rsA106("SumQty") & "")
@@ -210,7 +213,7 @@ Partial Public Class fmAP309
             Next
 
             fglist(i, fglist.Cols - 1) = vTotPrice
-            fglist(i, fglist.Cols - 2) = vQuotDate
+            fglist(i, fglist.Cols - 2) = vPrice
 
 
             fglist(i, fglist.Cols - 3) = FormatFS(vTotQty, gAmtFmt) '數量
@@ -219,20 +222,20 @@ Partial Public Class fmAP309
 
 
         '小計
-        vTotPrice = -1
+        vTypeRow = -1
         For i = fglist.Rows - 1 To 1 Step -1
 
             If fglist.RowData(i) = "TYPE" Then
-                vTotPrice = i
+                vTypeRow = i
             Else
-                If vTotPrice <> -1 Then
+                If vTypeRow <> -1 Then
                     For j = fglist.Cols - 3 To fglist.Cols - 1
                         ' The unit price column is skipped, so only quantity and amount are
                         ' summed. The quantity cell holds text formatted with gAmtFmt, which ValFS
                         ' turns back into a number.
                         If j <> fglist.Cols - 2 Then
                             '數量合計
-                            fglist(vTotPrice, j) = ValFS(fglist(vTotPrice, j)) + ValFS(fglist(i, j))
+                            fglist(vTypeRow, j) = ValFS(fglist(vTypeRow, j)) + ValFS(fglist(i, j))
                         End If
                     Next
                 End If
@@ -240,8 +243,8 @@ Partial Public Class fmAP309
         Next
 
         '加入表頭
-        Dim vPrint As New frmPrint
-        With vPrint
+        Dim frm As New frmPrint
+        With frm
             .ResetPage(fglist.Cols)
             .fvHeader = _T("月單品日統計(全)")
             .fvProgID = App.EXEName
@@ -272,25 +275,25 @@ Partial Public Class fmAP309
                 ' More than 19 columns means more than 15 days, which will not fit across a
                 ' portrait page.
                 If fglist.Cols > 19 Then .Orientation = VSPrinter8Lib.OrientationSettings.orLandscape
-                .TextAlign = CType(7, VSPrinter8Lib.TextAlignSettings)
+                .TextAlign = VSPrinter8Lib.TextAlignSettings.taRightBottom
 
                 .StartDoc()
                 .FontName = "Tahoma"
                 vtitle = _T("統計期間") & "#" & txtDateB.Text & "#" & txtDateE.Text & ";"
-                vPrint.AddFGLine((vtitle))
+                frm.AddFGLine(vtitle)
 
                 ' The header row uses "#" between cells and ";" at the end, the same separators
                 ' given in TableSep.
                 For j = 0 To fglist.Cols - 1
-                    vSum = vSum & fglist(0, j)
+                    vHeader = vHeader & fglist(0, j)
                     If j <> fglist.Cols - 1 Then
-                        vSum = vSum & "#"
+                        vHeader = vHeader & "#"
                     Else
-                        vSum = vSum & ";"
+                        vHeader = vHeader & ";"
                     End If
                 Next
-                .AddTable(vWidth, vSum, "", Color.Yellow, "", False)
-                vPrint.AddFGLine((vSum))
+                .AddTable(vWidth, vHeader, "", Color.Yellow, "", False)
+                frm.AddFGLine(vHeader)
 
                 For i = 1 To fglist.Rows - 1
                     vtitle = ""
@@ -302,8 +305,8 @@ Partial Public Class fmAP309
                             vtitle = vtitle & ";"
                         End If
                     Next
-                    .AddTable(vWidth, vSum, (vtitle), Color.Yellow, "", True)
-                    vPrint.AddFGLine((vtitle))
+                    .AddTable(vWidth, vHeader, vtitle, Color.Yellow, "", True)
+                    frm.AddFGLine(vtitle)
                 Next
 
                 .EndDoc()
