@@ -8,15 +8,15 @@ Partial Public Class fmAP309
     ''' </summary>
     Private Sub cmdItemTimeRpt_Click(sender As System.Object, e As System.EventArgs) Handles cmdItemTimeRpt.Click
         On Error GoTo ErrorHandler
-        Dim vMsg As String = "", vMsg2 As String = "", vAmt As Decimal, vSort As Integer
-        Dim AvgAll As Decimal, DRcd As FitsRS
+        Dim vMsg As String = "", vQty As Decimal, vSort As Integer
+        Dim AvgAll As Decimal, rs As FitsRS
         Dim vStrBody As Object, vStrH As Object
-        Dim blo As frmPrint
+        Dim frm As frmPrint
         Dim DateFr As DateTime = CVDate(txtDateB.Text)
         Dim DateE As DateTime = CVDate(txtDateE.Text), DateB As DateTime, vDateDiff As Integer
-        Dim vTotAmt As Decimal, vrow As Integer, vCol As Integer, vLine As Integer
-        Dim vOtem As Object, vK As Integer
-        Dim vItem As String
+        Dim vTotQty As Decimal, vrow As Integer, vCol As Integer, vLine As Integer
+        Dim vItemName As Object, vK As Integer
+        Dim vSlotName As String
 
         If DateE < DateFr Then vMsg = _T("結束日期比開始日期大, 請檢查", "") : DisplblMsg(lblMsg, vMsg) : Exit Sub
         ' DateDiff counts day boundaries, so adding 1 makes the range inclusive: the 1st to the
@@ -43,9 +43,9 @@ Partial Public Class fmAP309
             DateB = DateAdd(DateInterval.Day, 1, DateB)
         End While
 
-        blo = New frmPrint : blo.ResetPage(fglist.Cols)
-        blo.fvHeader = _T("單品時段分析", "") : blo.fvProgID = App.EXEName : blo.AddFGLine(blo.fvHeader)
-        With blo.vsp : .FontName = _T("新細明體", "") : .LineSpacing = 110 : .FontBold = False : .FontSize = 8 : .TableSep = "|;"
+        frm = New frmPrint : frm.ResetPage(fglist.Cols)
+        frm.fvHeader = _T("單品時段分析", "") : frm.fvProgID = App.EXEName : frm.AddFGLine(frm.fvHeader)
+        With frm.vsp : .FontName = _T("新細明體", "") : .LineSpacing = 110 : .FontBold = False : .FontSize = 8 : .TableSep = "|;"
             .Orientation = VSPrinter8Lib.OrientationSettings.orLandscape
             ' Column widths and alignment for the printed table; the day columns share one width
             ' and the last entry ends with ";".
@@ -61,29 +61,29 @@ Partial Public Class fmAP309
                         vStrBody = vStrBody & "420>|"
                 End Select
             Next
-            .TextAlign = CType(7, VSPrinter8Lib.TextAlignSettings) : .StartDoc()
+            .TextAlign = VSPrinter8Lib.TextAlignSettings.taRightBottom : .StartDoc()
             ' With no product selected, the report dialog is never shown.
             If Not fmMenuDisp.SelectItem Then .EndDoc() : GoTo NextStep
-            vOtem = ""
+            vItemName = ""
             For vrow = 1 To fmMenuDisp.fgList.Rows - 1
                 If fmMenuDisp.fgList.IsSelected(vrow) = False Then Continue For
-                ' vOtem is empty only before the first product, so every later product starts on a
+                ' vItemName is empty only before the first product, so every later product starts on a
                 ' new page.
-                If vOtem <> "" Then .NewPage()
-                vOtem = fmMenuDisp.fgList(vrow, 2)
-                .Paragraph = _T("品名:", "") & vOtem
-                blo.AddFGLine(_T("品名:", "") & vOtem)
+                If vItemName <> "" Then .NewPage()
+                vItemName = fmMenuDisp.fgList(vrow, 2)
+                .Paragraph = _T("品名:", "") & vItemName
+                frm.AddFGLine(_T("品名:", "") & vItemName)
                 ' Drops the previous product's rows and keeps only the header.
                 fglist.Rows = 1
                 For vK = 1 To fg6.Rows - 1
-                    vItem = fg6(vK, 0)
+                    vSlotName = fg6(vK, 0)
                     Dim vTIME1 As Object = fg6(vK, 1), vTIME2 As Object = fg6(vK, 2)
-                    vTotAmt = 0 : AvgAll = 0 : fglist.AddItem(vItem)
+                    vTotQty = 0 : AvgAll = 0 : fglist.AddItem(vSlotName)
                     For vCol = 1 To fglist.Cols - 3
                         DateB = fglist.ColData(vCol)
                         vSQL = "Select Sum(Qty) as SumQty From OrderI"
                         vSQL = vSQL & " Where OrderDate = " & goFC.QuotDate(DateB)
-                        vSQL = vSQL & "   And ItemName = " & QuotStr(vOtem)
+                        vSQL = vSQL & "   And ItemName = " & QuotStr(vItemName)
                         ' A slot that passes midnight needs OR, because no time is both after the
                         ' start and before the end.
                         If vTIME1 > vTIME2 Then    'e.g. 23:00 -> 0:30
@@ -94,35 +94,35 @@ Partial Public Class fmAP309
                             vSQL = vSQL & "   AND OrderTime <= " & QuotStr(vTIME2 & ":59")
                         End If
 
-                        DRcd = goFC.Execute(vSQL) : vAmt = 0
+                        rs = goFC.Execute(vSQL) : vQty = 0
                         ' Concatenating "" turns a Null sum on days without orders into text
                         ' before it is parsed.
-                        If Not DRcd.EOF Then vAmt = ValFS(DRcd("SumQty") & "")
-                        vTotAmt = vTotAmt + vAmt
+                        If Not rs.EOF Then vQty = ValFS(rs("SumQty") & "")
+                        vTotQty = vTotQty + vQty
                         ' Zero quantities print as blanks.
-                        If vAmt <> 0 Then fglist.Item(fglist.Rows - 1, vCol) = vAmt _
+                        If vQty <> 0 Then fglist.Item(fglist.Rows - 1, vCol) = vQty _
                         Else fglist.Item(fglist.Rows - 1, vCol) = ""
                     Next
                     ' Averages over every day in the range, including days without orders: a total
                     ' of 45 over 30 days gives 1.5.
-                    AvgAll = FormatFS(vTotAmt / vDateDiff, "0.0")
+                    AvgAll = FormatFS(vTotQty / vDateDiff, "0.0")
 
                     fglist.Item(fglist.Rows - 1, fglist.Cols - 2) = AvgAll
-                    fglist.Item(fglist.Rows - 1, fglist.Cols - 1) = vTotAmt
+                    fglist.Item(fglist.Rows - 1, fglist.Cols - 1) = vTotQty
                 Next
 
                 fglist.AddItem(_T("合計", ""))
                 For vCol = 1 To fglist.Cols - 3
                     ' Rows-2 leaves out the summary row that was just added.
-                    vAmt = fglist.Aggregate(C1.Win.C1FlexGrid.AggregateEnum.Sum, 1, vCol, fglist.Rows - 2, vCol)
-                    If vAmt <> 0 Then fglist.Item(fglist.Rows - 1, vCol) = vAmt _
+                    vQty = fglist.Aggregate(C1.Win.C1FlexGrid.AggregateEnum.Sum, 1, vCol, fglist.Rows - 2, vCol)
+                    If vQty <> 0 Then fglist.Item(fglist.Rows - 1, vCol) = vQty _
                     Else fglist.Item(fglist.Rows - 1, vCol) = ""
                 Next
-                vTotAmt = fglist.Aggregate(C1.Win.C1FlexGrid.AggregateEnum.Sum, 1, fglist.Cols - 1, fglist.Rows - 2, fglist.Cols - 1)
-                fglist.Item(fglist.Rows - 1, fglist.Cols - 1) = vTotAmt
+                vTotQty = fglist.Aggregate(C1.Win.C1FlexGrid.AggregateEnum.Sum, 1, fglist.Cols - 1, fglist.Rows - 2, fglist.Cols - 1)
+                fglist.Item(fglist.Rows - 1, fglist.Cols - 1) = vTotQty
                 ' The average is recomputed from the grand total instead of summing the rounded
                 ' slot averages.
-                AvgAll = FormatFS(vTotAmt / vDateDiff, "0.0")
+                AvgAll = FormatFS(vTotQty / vDateDiff, "0.0")
                 fglist.Item(fglist.Rows - 1, fglist.Cols - 2) = AvgAll
 
                 vStrH = ""
@@ -130,7 +130,7 @@ Partial Public Class fmAP309
                     vStrH = vStrH & fglist.Item(0, vSort)
                     If vSort <> fglist.Cols - 1 Then vStrH = vStrH & "|" Else vStrH = vStrH & ";"
                 Next
-                .AddTable(vStrBody, vStrH, , Color.Yellow) : blo.AddFGLine(vStrH)
+                .AddTable(vStrBody, vStrH, , Color.Yellow) : frm.AddFGLine(vStrH)
                 vLine = 1
                 For vLine = 1 To fglist.Rows - 1
                     Dim vStrOneLine As Object = ""
@@ -138,14 +138,14 @@ Partial Public Class fmAP309
                         vStrOneLine = vStrOneLine & fglist.Item(vLine, vSort)
                         If vSort <> fglist.Cols - 1 Then vStrOneLine = vStrOneLine & "|" Else vStrOneLine = vStrOneLine & ";"
                     Next
-                    .AddTable(vStrBody, vStrH, vStrOneLine, Color.Yellow, , True) : blo.AddFGLine(vStrOneLine)
+                    .AddTable(vStrBody, vStrH, vStrOneLine, Color.Yellow, , True) : frm.AddFGLine(vStrOneLine)
                 Next
             Next
             Me.Cursor = Cursors.Default : .EndDoc()
         End With
-        blo.ShowDialog()
+        frm.ShowDialog()
 NextStep:
-        On Error Resume Next : blo.Dispose() : Exit Sub
+        On Error Resume Next : frm.Dispose() : Exit Sub
 ErrorHandler:
         ErrorProc("cmdItemTimeRpt_Click")
         GoTo NextStep : Resume Next
