@@ -16,7 +16,6 @@ Partial Class fmAP309
         Dim rs As FitsRS
         Dim Columns As String
         Dim Headers As String
-        Dim mrptTitle As String = ""
         Dim cPreStr As String = "" '列印的前置訊息
         Dim Sumqty, SumAmt, Sumqty2, SumAmt2 As Decimal
         Dim dateB, dateE, Printer, ItemName, Data, dateData, d, LastDate
@@ -76,7 +75,7 @@ Partial Class fmAP309
 
                 If Trim(ItemName) = "" Then Continue For
 
-                .TextAlign = 6
+                .TextAlign = VSPrinter8Lib.TextAlignSettings.taLeftBottom
                 .FontBold = True '粗體列印
                 Data = _T("期間", "") & ": " & bmBase.FormatFS(dateB, bmBase.gCalendar) & "-" & bmBase.FormatFS(dateE, bmBase.gCalendar)
                 .Paragraph = Data
