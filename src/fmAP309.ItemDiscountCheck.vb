@@ -14,14 +14,14 @@ Partial Public Class fmAP309
         Dim vBD As Object = txtDateB.Text
         Dim vED As Object = txtDateE.Text
 
-        Dim vsp As New frmVSPBlank
-        vsp.ResetPage(12, "")
+        Dim frm As New frmVSPBlank
+        frm.ResetPage(12, "")
         Dim vTitle As Object = _T("單品折扣分析表")
-        vsp.fvHeader = vTitle
-        vsp.AddFGLine(vTitle)
-        vsp.fvProgID = App.EXEName & "C1"
-        vsp.vsp.TableSep = "#;"
-        With vsp.vsp
+        frm.fvHeader = vTitle
+        frm.AddFGLine(vTitle)
+        frm.fvProgID = App.EXEName & "C1"
+        frm.vsp.TableSep = "#;"
+        With frm.vsp
             .StartDoc()
             .FontSize = 12
             .MarginBottom = 12 * 60
@@ -29,16 +29,16 @@ Partial Public Class fmAP309
             .TextAlign = TextAlignSettings.taJustMiddle
             vTitle = bmBK3.gStoreID & _T("-單品折扣分析表")
             .Paragraph = vTitle
-            vsp.AddFGLine(vTitle)
+            frm.AddFGLine(vTitle)
             .FontSize = 11
             vTitle = _T("營業期間: ") & vBD & _T(" 至 ") & vED
             .Paragraph = vTitle
-            vsp.AddFGLine(vTitle)
+            frm.AddFGLine(vTitle)
             .CurrentY = .CurrentY + 100
 
             .FontBold = False
             Dim vTS, vTH As Object
-            Dim vInb, vITemName, vPName, vCQty, vItemPrice As Object
+            Dim vOrderDate, vITemName, vPName, vCQty, vItemPrice As Object
             Dim vCheckAmtTotal, vCustTotal, vSumAmt, vAmt, vPriceCap, vRemark As Object
             Dim vRefCheckNo, vLastCheckNo, vSumCheckAmt, vSumcheckAmt2, vPriceType As Object
             Dim vi, vq, vTypeNo As Object
@@ -49,7 +49,7 @@ Partial Public Class fmAP309
             vTH = _T(" 日期#帳單號#消費額#客數# 品項名稱-價別#原價#單價#數量#折價;")
             .AddTable(vTS, "", vTH, , Color.Yellow, True)
             vTitle = vTH
-            vsp.AddFGLine(vTitle)
+            frm.AddFGLine(vTitle)
 
             vSumCheckAmt = 0
             vSumQty = 0
@@ -72,7 +72,7 @@ Partial Public Class fmAP309
             vSQL = vSQL & " ORDER BY i.OrderDate, i.RefCheckNo, i.rno"
             rs = FitsDB.goFC.Execute(vSQL)
             While Not rs.EOF
-                vInb = rs!OrderDate & ""
+                vOrderDate = rs!OrderDate & ""
                 vRefCheckNo = rs!RefCheckNo & ""
                 vITemName = rs!ItemName & ""
                 vTypeNo = rs!TypeNo & ""
@@ -111,11 +111,11 @@ Partial Public Class fmAP309
                 ' print loop starts at column 2, so the key and the raw caption in column 1 are
                 ' never printed.
                 vKey = FixLenRight(vPriceCap, 20) & "_"
-                vKey = vKey & FormatFS(vInb, "YYYYMMDD") & "_"
+                vKey = vKey & FormatFS(vOrderDate, "YYYYMMDD") & "_"
                 vKey = vKey & vRefCheckNo
                 vTitle = vKey & vbTab
                 vTitle = vTitle & vPriceCap & vbTab
-                vTitle = vTitle & vInb & vbTab
+                vTitle = vTitle & vOrderDate & vbTab
                 vTitle = vTitle & vRefCheckNo & vbTab
                 vTitle = vTitle & vCheckAmtTotal & vbTab '消費額
                 vTitle = vTitle & vCustTotal & vbTab
@@ -128,7 +128,7 @@ Partial Public Class fmAP309
 
                 rs.MoveNext()
             End While
-            Dim vSumCheckAmtTotal As Object = 0, vSumCustTotal As Object = 0, vSumCheckAmtTotal2 As Object = 0
+            Dim vSumCheckAmtTotal As Object = 0, vTempSumQty As Object = 0, vTempSumDiscount As Object = 0
             For vi = 1 To fgTemp.Rows - 1
                 vPriceCap = fgTemp.Item(vi, 1)
                 vCheckAmtTotal = ValFS(fgTemp.Item(vi, 4))
@@ -140,10 +140,10 @@ Partial Public Class fmAP309
                 Next
                 vTitle = Mid(vTitle, 2) & ";"
                 vSumCheckAmtTotal = vSumCheckAmtTotal + vCheckAmtTotal
-                vSumCustTotal = vSumCustTotal + vCQty
-                vSumCheckAmtTotal2 = vSumCheckAmtTotal2 + vDiscount
+                vTempSumQty = vTempSumQty + vCQty
+                vTempSumDiscount = vTempSumDiscount + vDiscount
                 .AddTable(vTS, vTH, vTitle, Color.Yellow, "", True)
-                vsp.AddFGLine(vTitle)
+                frm.AddFGLine(vTitle)
             Next
             vTitle = ""
             vTitle = vTitle & "#"
@@ -152,14 +152,14 @@ Partial Public Class fmAP309
             ' three blanks, subtotal label under unit price, quantity, discount.
             vTitle = vTitle & vSumcheckAmt2 & _T("####小計#") & vSumQty & "#" & vSumDiscount & ";"
             .AddTable(vTS, vTH, vTitle, Color.Yellow, "", True)
-            vsp.AddFGLine(vTitle)
+            frm.AddFGLine(vTitle)
             .CurrentY = .CurrentY + 150
-            vsp.AddFGLine("")
+            frm.AddFGLine("")
 
         End With
-        vsp.vsp.EndDoc()
+        frm.vsp.EndDoc()
         Me.Cursor = System.Windows.Forms.Cursors.Default
-        vsp.ShowDialog()
+        frm.ShowDialog()
 ' Reached on normal completion too, so the cursor is reset either way; errors are reported and
 ' then resume here.
 ErrHandler:
@@ -176,7 +176,7 @@ ErrHandler2:
         ' Returns True only when a price was assigned; on False pvItemPrice is left as it was.
         GetItemPrice = False
         Dim rs As FitsRS
-        Dim vP1 As Object, pvPrice2 As Object, pvPrice3 As Object
+        Dim vP1 As Object, vP2 As Object, vP3 As Object
         Dim vP2c As Object, vP3c As Object
         '先取單品原價
         vSQL = "Select * from menuitem where itemname = " & QuotStr(pvItemName)
@@ -184,15 +184,15 @@ ErrHandler2:
         rs = FitsDB.goFC.Execute(vSQL)
         If rs.EOF Then Exit Function
         vP1 = ValFS(rs!Price1 & "")
-        pvPrice2 = ValFS(rs!price2 & "")
-        pvPrice3 = ValFS(rs!price3 & "")
+        vP2 = ValFS(rs!price2 & "")
+        vP3 = ValFS(rs!price3 & "")
         Select Case pvPriceType
             Case "1", "D1", "T1"
                 pvItemPrice = vP1
             Case "2", "D2", "T2"
-                pvItemPrice = pvPrice2
+                pvItemPrice = vP2
             Case "3", "D3", "T3"
-                pvItemPrice = pvPrice3
+                pvItemPrice = vP3
             Case "D", "T" '折價
                 vSQL = "Select * from menutype where typeno = " & QuotStr(pvTypeNo)
                 rs = FitsDB.goFC.Execute(vSQL)
@@ -203,10 +203,10 @@ ErrHandler2:
                 ' The caption match is a case-insensitive substring test; Price3Cap is checked
                 ' last, so it wins when both captions match. With no match, Price1 stays.
                 If vP2c <> "" Then
-                    If InStr(1, pvPriceCap, vP2c, CompareMethod.Text) > 0 Then pvItemPrice = pvPrice2
+                    If InStr(1, pvPriceCap, vP2c, CompareMethod.Text) > 0 Then pvItemPrice = vP2
                 End If
                 If vP3c <> "" Then
-                    If InStr(1, pvPriceCap, vP3c, CompareMethod.Text) > 0 Then pvItemPrice = pvPrice3
+                    If InStr(1, pvPriceCap, vP3c, CompareMethod.Text) > 0 Then pvItemPrice = vP3
                 End If
             Case Else
                 Exit Function
@@ -221,31 +221,29 @@ ErrHandler2:
     End Function
     Private Sub cmdItemMenuTypeCheck_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdItemMenuTypeCheck.Click
         On Error GoTo ErrHandler2
-        Dim vsp As frmVSPBlank
+        Dim frm As frmVSPBlank
         Dim rs As FitsRS
         Dim vMsg As String = ""
-        Dim vStoreID As String = ""
         Dim vKPrinter As Object
         vKPrinter = GetSetting("AP7", "KP", "CPrinter", "")
-        vsp = New frmVSPBlank
+        frm = New frmVSPBlank
 
         '沒有設過印表機
-        If vsp.IsPrinterInstalled(vKPrinter) = False Then
+        If frm.IsPrinterInstalled(vKPrinter) = False Then
             vMsg = "帳單印表機未安裝:" & vKPrinter
             MsgBox(vMsg, MsgBoxStyle.Information)
             Exit Sub
         End If
 
-        vsp.vsp.Device = vKPrinter
+        frm.vsp.Device = vKPrinter
         Me.Cursor = Cursors.WaitCursor
-        vsp.vsp.Preview = True
+        frm.vsp.Preview = True
 
         Dim vBDT, vEDT As String
         Dim vTS, vTH As Object
         Dim vCTItemName As String
         Dim vTD As Object
         Dim vLastTypeNo As String
-        Dim vSumCheckAmtTotal As Object = 0
         vBDT = txtDateB.Text
         vEDT = txtDateE.Text
         Dim vTypeName As String
@@ -262,8 +260,8 @@ ErrHandler2:
         Dim vT1, vT2 As Object
         rs = FitsDB.goFC.Execute(vSQL)
 
-        vsp.ResetPage(3, "")
-        With vsp.vsp
+        frm.ResetPage(3, "")
+        With frm.vsp
             .LineSpacing = 110
 
             .StartDoc()
@@ -273,23 +271,23 @@ ErrHandler2:
             .TextAlign = TextAlignSettings.taJustMiddle
             vTD = "類別差異檢查表"
             .Paragraph = vTD
-            vsp.AddFGLine(vTD)
+            frm.AddFGLine(vTD)
             .CurrentY = .CurrentY + 150
-            vsp.AddFGLine("")
+            frm.AddFGLine("")
             .FontSize = 9
             .FontBold = False
             vTD = "期間: " & vBDT & "-" & vEDT
             .Paragraph = vTD
-            vsp.AddFGLine(vTD)
+            frm.AddFGLine(vTD)
             .CurrentY = .CurrentY + 100
-            vsp.AddFGLine("")
+            frm.AddFGLine("")
             .TextAlign = TextAlignSettings.taJustMiddle
-            .TableBorder = 7
+            .TableBorder = TableBorderSettings.tbAll
             vTS = "<2000#<1600;"
             vTH = "項目名稱#備註;"
             vTD = vTH
             .AddTable(vTS, "", vTH)
-            vsp.AddFGLine(vTH)
+            frm.AddFGLine(vTH)
             vLastTypeNo = 0
             vT1 = "_X_"
             vT2 = "_X_"
@@ -313,7 +311,7 @@ ErrHandler2:
                     vTD = vTD & vCTItemName & "#"
                     vTD = vTD & "已不在類別:" & vCTTypeNo & "內" & ";"
                     .AddTable(vTS, vTH, vTD, , , True)
-                    vsp.AddFGLine(vTD)
+                    frm.AddFGLine(vTD)
                 End If
 
                 ' "_X_" marks that no earlier row exists; because the query orders by item name,
@@ -324,7 +322,7 @@ ErrHandler2:
                     vTD = vTD & vCTItemName & "#"
                     vTD = vTD & "重覆類別> " & vCTTypeNo & "/" & vT2 & ";"
                     .AddTable(vTS, vTH, vTD, , , True)
-                    vsp.AddFGLine(vTD)
+                    frm.AddFGLine(vTD)
                 End If
 
                 vT1 = vCTItemName
@@ -339,7 +337,7 @@ NextRec:
             .EndDoc()
         End With
         Me.Cursor = Cursors.Default
-        vsp.ShowDialog()
+        frm.ShowDialog()
 
 ErrHandler:
         On Error Resume Next
