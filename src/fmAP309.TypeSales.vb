@@ -22,7 +22,7 @@ Partial Public Class fmAP309
         Dim FF As Integer
         Dim typeAmt, sumAmt As Decimal
         Dim s1 As Object
-        Dim sPeriod, sTypeNo As String
+        Dim sTypeName, sTypeNo As String
         Dim bPrintBackOrder As Boolean
 
         myPrinter = GetSetting("AP7", "KP", "CPrinter", "")
@@ -50,8 +50,8 @@ Partial Public Class fmAP309
         For FF = 1 To fgType.Rows - 1
             If chkPrintSelect.Checked = True And fgType.IsSelected(FF) = False Then Continue For
             sTypeNo = fgType(FF, 1)
-            sPeriod = fgType(FF, 2)
-            sItem = _T("類 別") & "#" & sPeriod
+            sTypeName = fgType(FF, 2)
+            sItem = _T("類 別") & "#" & sTypeName
             fglist.AddItem(sItem)
             fglist.Cell(CellPropertySettings.flexcpAlignment, fglist.Rows - 1, 0) = AlignmentSettings.flexAlignCenterCenter
             fglist.Cell(CellPropertySettings.flexcpAlignment, fglist.Rows - 1, 1) = AlignmentSettings.flexAlignCenterCenter
@@ -150,13 +150,13 @@ GetNextItem:
             S = _T("品 項 名 稱#數量#金額;")
             For FF = 1 To fglist.Rows - 1
                 s1 = fglist(FF, 0)
-                sPeriod = fglist(FF, 1)
+                sTypeName = fglist(FF, 1)
                 sMsg = fglist.Cell(CellPropertySettings.flexcpText, FF, 0, FF, 2) & ";" '2011/10/27
                 If fglist.RowData(FF) = "T" Then
                     .CurrentY = .CurrentY + 400
                     .FontSize = 12
                     .TextAlign = TextAlignSettings.taLeftBottom
-                    .Paragraph = "  " & s1 & ": " & sPeriod
+                    .Paragraph = "  " & s1 & ": " & sTypeName
                     .CurrentY = .CurrentY + 100
                     .TextAlign = TextAlignSettings.taCenterBottom
                     .AddTable(sFmt, "", S)
@@ -190,7 +190,7 @@ ErrHand:
         Resume Next
     End Sub
 
-    Private Sub CheckBox1_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles chkNoCancelItem.CheckedChanged
+    Private Sub chkNoCancelItem_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles chkNoCancelItem.CheckedChanged
 
     End Sub
 
@@ -202,7 +202,7 @@ ErrHand:
         On Error GoTo ErrHand
         Dim fFrm As frmVSPBlank
         Dim fRs As FitsRS
-        Dim sSN As Object
+        Dim vPrinter As Object
         Dim sDateB As String = txtDateB.Text
         Dim sDateE As String = txtDateE.Text
         Me.Cursor = Cursors.WaitCursor
@@ -212,21 +212,21 @@ ErrHand:
 
         ' A printer typed into txtPrinter overrides the saved printer, but only if that printer is
         ' installed.
-        sSN = GetSetting("AP7", "KP", "CPrinter", "")
-        If sSN <> "" Then
-            If fFrm.IsPrinterInstalled(sSN) Then fFrm.vsp.Device = sSN
+        vPrinter = GetSetting("AP7", "KP", "CPrinter", "")
+        If vPrinter <> "" Then
+            If fFrm.IsPrinterInstalled(vPrinter) Then fFrm.vsp.Device = vPrinter
         End If
 
         If txtPrinter.Text <> "" Then
-            sSN = txtPrinter.Text
-            If fFrm.IsPrinterInstalled(sSN) Then fFrm.vsp.Device = sSN
+            vPrinter = txtPrinter.Text
+            If fFrm.IsPrinterInstalled(vPrinter) Then fFrm.vsp.Device = vPrinter
         End If
 
         fFrm.fvHeader = _T("內用外帶統計表")
         fFrm.fvProgID = App.EXEName & ""
         fFrm.ResetPage(10, "")
         Dim sFmt, s, sItem As String
-        Dim amt, sPeriod, tAmt, sumAmt As Object
+        Dim pct, sServType, tAmt, sumAmt As Object
 
         With fFrm.vsp
             .MarginLeft = 500
@@ -302,25 +302,25 @@ ErrHand:
             vSQL = vSQL & " Order BY servtype"
             fRs = FitsDB.goFC.Execute(vSQL)
             Do While Not fRs.EOF
-                sPeriod = fRs("ServType") & ""
+                sServType = fRs("ServType") & ""
                 tAmt = bmBase.ValFS(fRs("SumAmt") & "")
                 ' Rows with a blank service type are shown under the dine-in label.
-                If sPeriod = "" Then
-                    sPeriod = _T("內用")
+                If sServType = "" Then
+                    sServType = _T("內用")
                 End If
 
                 ' A zero total prints 0% for every row instead of dividing by zero.
                 If sumAmt = 0 Then
-                    amt = 0
+                    pct = 0
                 Else
                     ' The share is truncated to two decimals. For example, 1234 of 5000 gives
                     ' Int(2468) / 100 = 24.68. Rows can therefore add up to slightly less than the
                     ' 100% printed on the total line.
-                    amt = Int((tAmt * 10000 / sumAmt) + 0.0) / 100
+                    pct = Int((tAmt * 10000 / sumAmt) + 0.0) / 100
                 End If
-                sItem = sPeriod & "#"
+                sItem = sServType & "#"
                 sItem = sItem & bmBase.FormatFS(tAmt, bmBase.gAmtFmt) & "#" '2009/04/03
-                sItem = sItem & amt & "%;"
+                sItem = sItem & pct & "%;"
                 .AddTable(sFmt, s, sItem, "", "", True)
                 fFrm.AddFGLine(sItem)
                 fRs.MoveNext()
@@ -370,7 +370,7 @@ ErrHand:
             fFrm.vsp.Device = sPrinter
         End If
 
-        Dim sFmt, sItem, sMsg, S As String
+        Dim sFmt, sItem, sItemName, S As String
         Dim i As Integer
         Dim Amt, Qty, TAmt, TQty As Decimal
         Dim sRemark As Object
@@ -438,25 +438,25 @@ ErrHand:
                 fFrm.AddFGLine(sItem)
                 TQty = 0 : TAmt = 0
                 For i = 1 To fgMenuItem.Rows - 1
-                    sMsg = fgMenuItem(i, 1)
+                    sItemName = fgMenuItem(i, 1)
                     ' Blank item names in the grid are skipped rather than queried.
-                    If Trim(sMsg) = "" Then Continue For
+                    If Trim(sItemName) = "" Then Continue For
                     '計算總數
                     vSQL = "Select ItemName, Remark , Sum(Qty) as SumQty, Sum(Amt) as SumAmt"
                     vSQL = vSQL & " From orderi"
-                    vSQL = vSQL & " Where ItemName = " & QuotStr(sMsg)
+                    vSQL = vSQL & " Where ItemName = " & QuotStr(sItemName)
                     vSQL = vSQL & "   AND OrderDate >= " & FitsDB.goFC.QuotDate(sDateB)
                     vSQL = vSQL & "   AND OrderDate <= " & FitsDB.goFC.QuotDate(sDateE)
                     vSQL = vSQL & " Group BY ItemName, Remark"
                     fRs = FitsDB.goFC.Execute(vSQL)
                     Do While Not fRs.EOF
                         sRemark = fRs("Remark") & ""
-                        sMsg = fRs("ItemName") & ""
+                        sItemName = fRs("ItemName") & ""
                         Qty = ValFS(fRs("SumQTy") & "")
                         Amt = ValFS(fRs("SumAmt") & "")
                         TQty = TQty + Qty
                         TAmt = TAmt + Amt
-                        S = sMsg & "#"
+                        S = sItemName & "#"
                         S = S & sRemark & "#"
                         S = S & CStr(Qty) & "#"
                         S = S & bmBase.FormatFS(Amt, bmBase.gAmtFmt) & ";"  '2009/04/03
