@@ -36,8 +36,8 @@ Partial Public Class fmAP309
             Dim vSumID As Object
             Dim vRemark As Object
             Dim vCheckDate As Object
-            Dim vTotalQty As Object
-            Dim vQty1, vQty2, vQty3 As Object
+            Dim vTotalDisc As Object
+            Dim vQty1, vQty2, vDayDisc As Object
 
             With .vsp
                 .StartDoc()
@@ -65,7 +65,7 @@ Partial Public Class fmAP309
                 vRep_ID = vspHead : frmP.AddFGLine(vRep_ID)
 
 
-                vTotalQty = 0 : vQty3 = 0 : vSumID = ""
+                vTotalDisc = 0 : vDayDisc = 0 : vSumID = ""
 
                 ' Both date bounds are inclusive. Only bills with a non-zero discount are listed.
                 vSQL = "  Select * From OCHECK "
@@ -90,24 +90,24 @@ Partial Public Class fmAP309
                     ' unset until a row is read.
                     If vSumID = "" Then
                         vSumID = vCheckDate
-                        vQty1 = 0 : vQty2 = 0 : vQty3 = 0
+                        vQty1 = 0 : vQty2 = 0 : vDayDisc = 0
                     ElseIf vCheckDate <> vSumID Then
 
                         ' This writes the finished day's totals before the counters are reset for
-                        ' the new date. vQty3 is that day's discount sum, vQty2 counts all listed
+                        ' the new date. vDayDisc is that day's discount sum, vQty2 counts all listed
                         ' items and vQty1 counts S1 and SN items.
-                        vRep_ID = vSumID & "#" : vRep_ID = vRep_ID & _T("日折扣總額:", "") & vQty3 & "#"
+                        vRep_ID = vSumID & "#" : vRep_ID = vRep_ID & _T("日折扣總額:", "") & vDayDisc & "#"
                         vRep_ID = vRep_ID & _T("單品小計:", "") & vQty2 & _T(", 主餐(S1)日小計:", "") & vQty1 & ";"
                         .AddTable("^1400#^3500#^4500;", vspHead, vRep_ID, Drawing.Color.Yellow, "", True)
                         frmP.AddFGLine(vRep_ID)
 
                         vSumID = vCheckDate
-                        vQty1 = 0 : vQty2 = 0 : vQty3 = 0
+                        vQty1 = 0 : vQty2 = 0 : vDayDisc = 0
                     End If
 
-                    ' vTotalQty sums the discounts of every day and is printed as the grand total.
-                    vTotalQty = vTotalQty + vDisc
-                    vQty3 = vQty3 + vDisc
+                    ' vTotalDisc sums the discounts of every day and is printed as the grand total.
+                    vTotalDisc = vTotalDisc + vDisc
+                    vDayDisc = vDayDisc + vDisc
 
                     vRep_ID = vCheckDate & "#" : vRep_ID = vRep_ID & vKey & "#" : vRep_ID = vRep_ID & vAmt & "#"
                     vRep_ID = vRep_ID & vDisc & "#"
@@ -161,7 +161,7 @@ Partial Public Class fmAP309
 
                 ' The last day never meets a date change, so its subtotal is written here. If no
                 ' bill matched, the date and item counts print blank and the discount shows 0.
-                vRep_ID = vSumID & "#" : vRep_ID = vRep_ID & _T("日折扣總額:", "") & vQty3 & "#"
+                vRep_ID = vSumID & "#" : vRep_ID = vRep_ID & _T("日折扣總額:", "") & vDayDisc & "#"
                 vRep_ID = vRep_ID & _T("單品小計:", "") & vQty2 & _T(", 主餐(S1)日小計:", "") & vQty1 & ";"
                 .AddTable("^1400#^3500#^4500;", vspHead, vRep_ID, Drawing.Color.Yellow, "", True)
                 frmP.AddFGLine(vRep_ID)
@@ -169,7 +169,7 @@ Partial Public Class fmAP309
                 ' The row comes out as "", "", 合計, total, so the total sits under the discount
                 ' column.
                 vRep_ID = "" : vRep_ID = vRep_ID & "#" : vRep_ID = vRep_ID & _T("#合計#", "")
-                vRep_ID = vRep_ID & vTotalQty & ";"
+                vRep_ID = vRep_ID & vTotalDisc & ";"
                 .AddTable(vspTable, vspHead, vRep_ID, Drawing.Color.Yellow, "", True)
                 frmP.AddFGLine(vRep_ID)
 
