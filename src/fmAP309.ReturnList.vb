@@ -28,7 +28,7 @@ Partial Public Class fmAP309
             .StartDoc()                             '開始列印
 
             .CurrentY = .CurrentY + 200
-            .TextAlign = 7
+            .TextAlign = VSPrinter8Lib.TextAlignSettings.taRightBottom
             .Paragraph = _T("統計期間") & ": " & vDateB & _T(" 至 ") & vDateE
             vCpNo = _T("#統計期間:#") & vDateB & _T("#至#") & vDateE
             frm.AddFGLine(vCpNo)
@@ -198,7 +198,7 @@ EEEE: '錯誤處理
             ' A wide page prints in two columns. A narrow page prints in one column, with the
             ' period split over two lines.
             If .PageWidth > 5000 Then
-                .Columns = 2 : .FontSize = 11 : .FontBold = True : .TextAlign = 0
+                .Columns = 2 : .FontSize = 11 : .FontBold = True : .TextAlign = VSPrinter8Lib.TextAlignSettings.taLeftTop
                 .Paragraph = _T("    轉出/轉入明細表")
                 .Paragraph = _T("店名") & ": " & gStoreID
                 vTmp = _T("店名") & ": " & gStoreID
@@ -224,7 +224,7 @@ EEEE: '錯誤處理
                 ' This is the same rule for the narrow page: 3300+550 = 1450+550+1300+550 = 3850.
                 vDetailFormat = "^1450#^550#<1300#>550;"
                 vTitleFormat = "<3300#550;"
-                .TextAlign = 7
+                .TextAlign = VSPrinter8Lib.TextAlignSettings.taRightBottom
             End If
             .CurrentY = .CurrentY + 100
             frm.AddFGLine("")
