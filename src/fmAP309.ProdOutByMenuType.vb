@@ -6,8 +6,6 @@ Partial Public Class fmAP309
         Dim vSumAmt, vSumCnt, vTypeName, sLastTyp, vSumSumAmt As Object
         Dim sDate2, iQty, iAmt, sPrice1, sTypeNo, sItemName As Object
         Dim rb, rs2 As FitsRS
-        Dim sTime As String = ""
-        Dim sDate1 As String = ""
         Dim sDate, eDate As Object, sCPrinter As Object
         On Error GoTo MyErrHand  '有Error到MyErrHand做
 
@@ -19,13 +17,13 @@ Partial Public Class fmAP309
         Me.Cursor = Cursors.WaitCursor
         DoEvents()
 
-        Dim vw As New frmVSPBlank
+        Dim frm As New frmVSPBlank
 
         sCPrinter = GetSetting("AP7", "KP", "CPrinter", "")
 
         If sCPrinter <> "" Then
-            If vw.IsPrinterInstalled(sCPrinter) Then
-                vw.vsp.Device = sCPrinter
+            If frm.IsPrinterInstalled(sCPrinter) Then
+                frm.vsp.Device = sCPrinter
             End If
         End If
 
@@ -33,18 +31,18 @@ Partial Public Class fmAP309
         ' one. A printer that is not installed is ignored.
         If Me.txtPrinter.Text <> "" Then
             sCPrinter = txtPrinter.Text
-            If vw.IsPrinterInstalled(sCPrinter) Then
-                vw.vsp.Device = sCPrinter
+            If frm.IsPrinterInstalled(sCPrinter) Then
+                frm.vsp.Device = sCPrinter
             End If
         End If
 
         ' AP52套用
-        vw.fvHeader = _T("類別轉出統計表")
-        vw.fvProgID = App.EXEName & "_ProdOutByMenuType"
-        vw.ResetPage(10)
+        frm.fvHeader = _T("類別轉出統計表")
+        frm.fvProgID = App.EXEName & "_ProdOutByMenuType"
+        frm.ResetPage(10)
 
-        Dim sFmt, S1unit, S2unit
-        With vw.vsp
+        Dim sFmt, sHeader, sLine
+        With frm.vsp
             .MarginLeft = 500
             .MarginRight = 500
             .StartDoc()
@@ -56,24 +54,24 @@ Partial Public Class fmAP309
                 .Columns = 2
                 .FontSize = 11
                 .FontBold = True
-                .TextAlign = 0
+                .TextAlign = VSPrinter8Lib.TextAlignSettings.taLeftTop
                 .Paragraph = _T("    類別轉出統計表")
 
                 .Paragraph = _T("店名") & ": " & gStoreID
 
-                S2unit = _T("店名") & ": " & gStoreID
-                vw.AddFGLine((S2unit))
+                sLine = _T("店名") & ": " & gStoreID
+                frm.AddFGLine(sLine)
                 .Paragraph = _T("期間") & ": " & sDate & "-" & eDate
-                S2unit = _T("期間") & ": " & sDate & "-" & eDate
-                vw.AddFGLine((S2unit))
+                sLine = _T("期間") & ": " & sDate & "-" & eDate
+                frm.AddFGLine(sLine)
 
                 .FontSize = 10
                 .FontBold = False
                 ' There are four column widths, one for each header cell. The last three are
                 ' right-aligned.
                 sFmt = "2500#>550#>570#>900;"
-                S1unit = _T("品  項#單價#數量#金額;")
-                vw.AddFGLine((S1unit))
+                sHeader = _T("品  項#單價#數量#金額;")
+                frm.AddFGLine(sHeader)
             Else
                 '列印時，只印一份
                 .FontSize = 10
@@ -89,9 +87,9 @@ Partial Public Class fmAP309
                 .Columns = 1
                 '---- AP52套用------------------
                 sFmt = "2000#>550#>550#>750;"
-                S1unit = "品  項#單價#數量#金額;"
-                vw.AddFGLine((S1unit))
-                .TextAlign = 7
+                sHeader = "品  項#單價#數量#金額;"
+                frm.AddFGLine(sHeader)
+                .TextAlign = VSPrinter8Lib.TextAlignSettings.taRightBottom
             End If
 
             'Main query
@@ -118,9 +116,9 @@ Partial Public Class fmAP309
                 ' yet.
                 If sTypeNo <> sLastTyp Then
                     If sLastTyp <> "" Then
-                        S2unit = _T("類別") & ": " & vTypeName & _T("#合計#") & vSumCnt & "#" & FormatFS(vSumAmt, gAmtFmt)
-                        .AddTable(sFmt, , S2unit)
-                        vw.AddFGLine((S2unit))
+                        sLine = _T("類別") & ": " & vTypeName & _T("#合計#") & vSumCnt & "#" & FormatFS(vSumAmt, gAmtFmt)
+                        .AddTable(sFmt, , sLine)
+                        frm.AddFGLine(sLine)
                         .Paragraph = ""     'Space
                     End If
                     vSumCnt = 0
@@ -140,9 +138,9 @@ Partial Public Class fmAP309
                         vPrice2Cap = rs2("Price2Cap") & ""
                         vPrice3Cap = rs2("Price3Cap") & ""
                     End If
-                    S1unit = _T("品項名稱#單價#數量#金額;")
-                    .AddTable(sFmt, , S1unit)
-                    vw.AddFGLine((S1unit))
+                    sHeader = _T("品項名稱#單價#數量#金額;")
+                    .AddTable(sFmt, , sHeader)
+                    frm.AddFGLine(sHeader)
                     sLastTyp = sTypeNo
                 End If
                 sItemName = rb("ItemName") & ""
@@ -163,36 +161,36 @@ Partial Public Class fmAP309
                 vSumCnt = vSumCnt + iQty
                 vSumAmt = vSumAmt + iAmt
                 vSumSumAmt = vSumSumAmt + iAmt
-                S2unit = sItemName & "#"
-                S2unit = S2unit & sPrice1 & "#"
-                S2unit = S2unit & iQty & "#"
-                S2unit = S2unit & FormatFS(iAmt, gAmtFmt)
+                sLine = sItemName & "#"
+                sLine = sLine & sPrice1 & "#"
+                sLine = sLine & iQty & "#"
+                sLine = sLine & FormatFS(iAmt, gAmtFmt)
                 ' Zero-quantity items add nothing to the totals and get no printed line.
                 If iQty = 0 Then
                 Else
-                    .AddTable(sFmt, S1unit, S2unit, , , True)
-                    vw.AddFGLine((S2unit))
+                    .AddTable(sFmt, sHeader, sLine, , , True)
+                    frm.AddFGLine(sLine)
                 End If
                 rb.MoveNext()
             Loop
 
             ' The last category never sees a TypeNo change, so its subtotal is printed after the
             ' loop.
-            S2unit = _T("類別") & ": " & vTypeName & _T("#合計#") & vSumCnt & "#" & FormatFS(ValFS(vSumAmt), gAmtFmt)
-            vw.AddFGLine((S2unit))
-            .AddTable(sFmt, , S2unit)
+            sLine = _T("類別") & ": " & vTypeName & _T("#合計#") & vSumCnt & "#" & FormatFS(ValFS(vSumAmt), gAmtFmt)
+            frm.AddFGLine(sLine)
+            .AddTable(sFmt, , sLine)
             .Paragraph = ""
             '*** Add 101.04.13:總計改到下面, 以免跟銷貨淨額混淆 ***
             .Paragraph = _T(" [轉出金額合計:") & FormatFS(vSumSumAmt, gAmtFmt) & "] "
-            S2unit = " [轉出金額合計:" & FormatFS(vSumSumAmt, gAmtFmt) & "]"
-            vw.AddFGLine((S2unit))
+            sLine = " [轉出金額合計:" & FormatFS(vSumSumAmt, gAmtFmt) & "]"
+            frm.AddFGLine(sLine)
 
             .Columns = 1
             .EndDoc()
         End With
 
         Me.Cursor = Cursors.Default
-        vw.ShowDialog()
+        frm.ShowDialog()
 Ending:
         On Error Resume Next
         Me.Cursor = Cursors.Default
