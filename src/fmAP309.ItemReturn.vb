@@ -15,7 +15,7 @@ Partial Public Class fmAP309
         On Error GoTo ErrorHandler
 
         Dim oRes As FitsRS
-        Dim obj As frmVSPBlank
+        Dim frm As frmVSPBlank
         Dim vY As String = ""
         Dim vDateB, vDateE, vItemName, vCPrinter As Object
         Dim vDate As Object
@@ -31,30 +31,30 @@ Partial Public Class fmAP309
         Cursor = Cursors.WaitCursor
         bmBase.DoEvents()
 
-        obj = New frmVSPBlank
+        frm = New frmVSPBlank
         ' The saved printer is applied first; a name in the text box then overrides it. A printer
         ' is only assigned if it is installed, otherwise the preview's current device stays.
         vCPrinter = GetSetting("AP7", "KP", "CPrinter", "")
         If vCPrinter <> "" Then
-            If obj.IsPrinterInstalled(vCPrinter) Then
-                obj.vsp.Device = vCPrinter
+            If frm.IsPrinterInstalled(vCPrinter) Then
+                frm.vsp.Device = vCPrinter
             End If
         End If
 
         If txtPrinter.Text <> "" Then vCPrinter = txtPrinter.Text
 
         If vCPrinter <> "" Then
-            If obj.IsPrinterInstalled(vCPrinter) Then
-                obj.vsp.Device = vCPrinter
+            If frm.IsPrinterInstalled(vCPrinter) Then
+                frm.vsp.Device = vCPrinter
             End If
         End If
 
-        obj.fvHeader = bmBase._T("2欄式退菜統計表", "")
-        obj.fvProgID = App.EXEName & "_2Col"
+        frm.fvHeader = bmBase._T("2欄式退菜統計表", "")
+        frm.fvProgID = App.EXEName & "_2Col"
 
-        obj.ResetPage(10, "")
+        frm.ResetPage(10, "")
 
-        With obj.vsp
+        With frm.vsp
             .StartDoc()
             ' Cells are split on "#" and rows end with ";", so every row string built below must
             ' follow that layout.
@@ -68,16 +68,16 @@ Partial Public Class fmAP309
 
                 .FontSize = 11
                 .FontBold = True
-                .TextAlign = 0
+                .TextAlign = VSPrinter8Lib.TextAlignSettings.taLeftTop
                 .Paragraph = _T("店名", "") & ": " & gStoreID
 
                 vY = _T("店名", "") & ": " & gStoreID
-                obj.AddFGLine(vY)
+                frm.AddFGLine(vY)
 
                 .Paragraph = _T("期間", "") & ": " & vDateB & "-" & vDateE
 
                 vY = _T("期間", "") & ": " & vDateB & "-" & vDateE
-                obj.AddFGLine(vY)
+                frm.AddFGLine(vY)
 
                 .FontSize = 10
                 .FontBold = False
@@ -85,7 +85,7 @@ Partial Public Class fmAP309
                 vWidth = ">2230#600#>1050;"
                 vAlign = ""
                 vHeader = _T("品  項#數量#金額;", "")
-                obj.AddFGLine(vHeader)
+                frm.AddFGLine(vHeader)
             Else
                 .MarginLeft = 350
                 .MarginRight = 350
@@ -101,8 +101,8 @@ Partial Public Class fmAP309
                 vWidth = "<2200#>600#>1050;"
                 vAlign = ""
                 vHeader = _T("品  項#數量#金額;", "")
-                obj.AddFGLine(vHeader)
-                .TextAlign = 7
+                frm.AddFGLine(vHeader)
+                .TextAlign = VSPrinter8Lib.TextAlignSettings.taRightBottom
             End If
 
             .AddTable(vWidth, vAlign, vHeader, "", "", False)
@@ -131,7 +131,7 @@ Partial Public Class fmAP309
                 vY = vY & vAmt & ";"
 
                 .AddTable(vWidth, vHeader, vY, "", "", True)
-                obj.AddFGLine(vY)
+                frm.AddFGLine(vY)
 
                 oRes.MoveNext()
             Loop
@@ -139,7 +139,7 @@ Partial Public Class fmAP309
             .EndDoc()
         End With
         Cursor = Cursors.Default
-        obj.ShowDialog()
+        frm.ShowDialog()
 
         ' An error ends the report at EndSub, which always restores the cursor.
         GoTo EndSub
@@ -155,7 +155,7 @@ EndSub:
         On Error GoTo ErrorHandler
 
         Dim oRes As FitsRS
-        Dim obj As frmVSPBlank
+        Dim frm As frmVSPBlank
         Dim vMsg As String = ""
         Dim vDateB, vDateE, vCPrinter As Object
         Dim vOrderTime, vItemName, vOrderUserID, vRemark As Object
@@ -166,7 +166,7 @@ EndSub:
 
         Enabled = False
         Cursor = Cursors.WaitCursor
-        obj = New frmVSPBlank
+        frm = New frmVSPBlank
 
         vDateB = txtDateB.Text
         vDateE = txtDateE.Text
@@ -183,16 +183,16 @@ EndSub:
 
         vCPrinter = GetSetting("AP7", "KP", "CPrinter", "")
         If vCPrinter <> "" Then
-            If obj.IsPrinterInstalled(vCPrinter) Then
-                obj.vsp.Device = vCPrinter
+            If frm.IsPrinterInstalled(vCPrinter) Then
+                frm.vsp.Device = vCPrinter
             End If
         End If
 
         If txtPrinter.Text <> "" Then vCPrinter = txtPrinter.Text
 
         If vCPrinter <> "" Then
-            If obj.IsPrinterInstalled(vCPrinter) Then
-                obj.vsp.Device = vCPrinter
+            If frm.IsPrinterInstalled(vCPrinter) Then
+                frm.vsp.Device = vCPrinter
             End If
         End If
 
@@ -201,10 +201,10 @@ EndSub:
         Enabled = False
 
         '主檔..
-        obj.fvHeader = _T("退單明細表(8CM)", "")
+        frm.fvHeader = _T("退單明細表(8CM)", "")
 
-        obj.ResetPage(5, "")
-        With obj.vsp
+        frm.ResetPage(5, "")
+        With frm.vsp
             .TableSep = "#;"
             .MarginLeft = 100
             .StartDoc()
@@ -212,20 +212,20 @@ EndSub:
             ' Wide pages print in two columns.
             If .PageWidth > 5000 Then .Columns = 2
 
-            .TextAlign = 7
+            .TextAlign = VSPrinter8Lib.TextAlignSettings.taRightBottom
             .FontSize = 12
             .FontBold = True
 
             vText = _T("退單明細表(TM88)", "")
             .Paragraph = vText
-            obj.AddFGLine(vText)
+            frm.AddFGLine(vText)
 
             .CurrentY = .CurrentY + 150
 
-            .TextAlign = 6
+            .TextAlign = VSPrinter8Lib.TextAlignSettings.taLeftBottom
             .Paragraph = _T("店名", "") & ": " & gStoreID
 
-            obj.AddFGLine(_T("店名", "") & ": " & gStoreID)
+            frm.AddFGLine(_T("店名", "") & ": " & gStoreID)
 
             .CurrentY = .CurrentY + 50
 
@@ -235,7 +235,7 @@ EndSub:
 
             vText = _T("統計期間", "") & ": " & vDateB & "-" & vDateE
             .Paragraph = vText
-            obj.AddFGLine(vText)
+            frm.AddFGLine(vText)
             .CurrentY = .CurrentY + 100
 
             ' The dates become date values only here, so the header above still shows the text as
@@ -263,12 +263,12 @@ EndSub:
                     .Paragraph = ""
                     vText = _T("※日期:", "") & Format(vOrderDate, gCalendar)
                     .Paragraph = vText
-                    obj.AddFGLine(vText)
+                    frm.AddFGLine(vText)
 
                     vHeader = _T("時間#項目#數#人員/原因", "")
                     vWidth = "<650#<1500#>450#<1200;"
                     .AddTable(vWidth, "", vHeader, "", "", True)
-                    obj.AddFGLine(vHeader)
+                    frm.AddFGLine(vHeader)
 
                     Do While oRes.EOF = False
                         vOrderTime = bmBase.FormatFS(oRes.FIELDS("ordertime") & "", "hh:mm")
@@ -286,7 +286,7 @@ EndSub:
                         vText = vText & vRemark & ";"
 
                         .AddTable(vWidth, vHeader, vText, "", "", True)
-                        obj.AddFGLine(vText)
+                        frm.AddFGLine(vText)
                         oRes.MoveNext()
                     Loop
                 End If
@@ -296,7 +296,7 @@ EndSub:
             .EndDoc()
         End With
 
-        obj.ShowDialog()
+        frm.ShowDialog()
 
         vMsg = _T("列印完成", "")
         DisplblMsg(lblMsg, vMsg, 0)
