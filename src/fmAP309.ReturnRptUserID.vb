@@ -7,10 +7,10 @@ Partial Public Class fmAP309
     Private Sub cmdReturnRptUserID_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdReturnRptUserID.Click
         On Error GoTo ErrHand
         ' 点单人员退单明细表
-        Dim vB1 As frmVSPBlank
+        Dim frm As frmVSPBlank
         Dim vRs As FitsRS
-        Dim vB1Width As Object
-        Dim vB1Title As Object
+        Dim vWidth As Object
+        Dim vTitle As Object
         Dim vStr As String = ""
         Dim vCPrinter As Object
         Dim vDateB As Object = txtDateB.Text
@@ -22,19 +22,19 @@ Partial Public Class fmAP309
         Dim vTmpUserID As Object
         Dim vRemark As Object
 
-        vB1 = New frmVSPBlank
+        frm = New frmVSPBlank
         vCPrinter = GetSetting("AP7", "KP", "CPrinter", "")
         ' If the saved printer is not installed, the preview keeps whatever device it already had.
-        If vB1.IsPrinterInstalled(vCPrinter) Then
-            vB1.vsp.Device = vCPrinter
+        If frm.IsPrinterInstalled(vCPrinter) Then
+            frm.vsp.Device = vCPrinter
         Else
             ' Error, why ?
         End If
-        vB1.ResetPage(10, "")
+        frm.ResetPage(10, "")
 
-        vB1.fvHeader = _T("點單人員退菜統計表", "")
+        frm.fvHeader = _T("點單人員退菜統計表", "")
 
-        With vB1.vsp
+        With frm.vsp
             .MarginLeft = 300
             .MarginRight = 300
             .PhysicalPage = False
@@ -46,14 +46,14 @@ Partial Public Class fmAP309
             .TextAlign = VSPrinter8Lib.TextAlignSettings.taRightBottom
             .Paragraph = _T("點單人員退菜統計表", "")
             .CurrentY += 150
-            vB1.AddFGLine(_T("點單人員退菜統計表", ""))
+            frm.AddFGLine(_T("點單人員退菜統計表", ""))
 
             .FontSize = 9
             .FontBold = False
             .TextAlign = VSPrinter8Lib.TextAlignSettings.taLeftBottom
             .Paragraph = _T("統計期間", "") & ": " & vDateB & _T(" 至 ", "") & vDateE
             .CurrentY += 150
-            vB1.AddFGLine(_T("統計期間", "") & ": " & vDateB & _T(" 至 ", "") & vDateE)
+            frm.AddFGLine(_T("統計期間", "") & ": " & vDateB & _T(" 至 ", "") & vDateE)
 
             .LineSpacing = 120
             .SpaceBefore = 50
@@ -63,12 +63,12 @@ Partial Public Class fmAP309
             .FontSize = 10
             ' Column widths follow the "#;" TableSep set above. "#" separates columns and ";" ends
             ' a row. Alignment marks such as "<" and ">" lead each width.
-            vB1Width = "<1100#<1500#>950;"
-            vB1Title = _T("點單人員#類別#退單金額;", "")
-            .AddTable(vB1Width, "", vB1Title, "", Color.Yellow, True)
+            vWidth = "<1100#<1500#>950;"
+            vTitle = _T("點單人員#類別#退單金額;", "")
+            .AddTable(vWidth, "", vTitle, "", Color.Yellow, True)
             ' Every row added to the printed table is also sent to AddFGLine, so the two outputs
             ' stay row-for-row in step and must be changed together.
-            vB1.AddFGLine(vB1Title)
+            frm.AddFGLine(vTitle)
             vSQL = "select  OrderUserID, Remark , sum(Qty) as SumQty , sum(qty * price) as SumAmt from orderi "
             vSQL &= " where OrderDate >= " & goFC.QuotDate(vDateB)
             vSQL &= " AND OrderDate <= " & goFC.QuotDate(vDateE)
@@ -94,8 +94,8 @@ Partial Public Class fmAP309
                     If vTmpUserID <> "_XX_" Then
                         vStr = "" & _T("#合計#", "")
                         vStr &= FormatFS(vTotUserAmt, gAmtFmt) & ";"
-                        .AddTable(vB1Width, vB1Title, vStr, Color.Yellow, "", True)
-                        vB1.AddFGLine(vStr)
+                        .AddTable(vWidth, vTitle, vStr, Color.Yellow, "", True)
+                        frm.AddFGLine(vStr)
                         vTmpUserID = vUserID
                     Else
                         vTmpUserID = vUserID
@@ -111,28 +111,28 @@ Partial Public Class fmAP309
                 vTotAmt += vItemAmt
                 vStr &= vRemark & "#"
                 vStr &= FormatFS(vItemAmt, gAmtFmt) & ";"
-                .AddTable(vB1Width, vB1Title, vStr, Color.Yellow, "", True)
-                vB1.AddFGLine(vStr)
+                .AddTable(vWidth, vTitle, vStr, Color.Yellow, "", True)
+                frm.AddFGLine(vStr)
                 vRs.MoveNext()
             End While
             ' The last member's subtotal, as no later change of ID prints it.
             If vTmpUserID <> "_XX_" Then
                 vStr = "" & _T("#合計#", "")
                 vStr &= FormatFS(vTotUserAmt, gAmtFmt) & ";"
-                .AddTable(vB1Width, vB1Title, vStr, Color.Yellow, "", True)
-                vB1.AddFGLine(vStr)
+                .AddTable(vWidth, vTitle, vStr, Color.Yellow, "", True)
+                frm.AddFGLine(vStr)
             End If
 
             vStr = _T("合計", "") & ":#"
             vStr &= "" & "#"
             vStr &= FormatFS(ValFS(vTotAmt), gAmtFmt) & ";"
-            .AddTable(vB1Width, vB1Title, vStr, Color.Yellow, "", True)
+            .AddTable(vWidth, vTitle, vStr, Color.Yellow, "", True)
             .CurrentY += 200
-            vB1.AddFGLine(vStr)
+            frm.AddFGLine(vStr)
             .EndDoc()
         End With
 
-        vB1.ShowDialog()
+        frm.ShowDialog()
 ExitSub:
         On Error Resume Next
         Exit Sub
@@ -145,10 +145,10 @@ ErrHand:
     Private Sub cmdItemReturn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdItemReturn.Click
         On Error GoTo ErrHand
 
-        Dim vB1 As frmVSPBlank
+        Dim frm As frmVSPBlank
         Dim vRs As FitsRS
-        Dim vB1Width As Object
-        Dim vB1Title As Object
+        Dim vWidth As Object
+        Dim vTitle As Object
         Dim vStr As String = ""
         Dim vCPrinter As Object
         Dim vDateB As Object
@@ -161,9 +161,9 @@ ErrHand:
 
         Me.Enabled = False
 
-        vB1 = New frmVSPBlank
+        frm = New frmVSPBlank
 
-        vB1.fvHeader = _T("退菜分項統計表 (8cm)", "")
+        frm.fvHeader = _T("退菜分項統計表 (8cm)", "")
 
         Dim vWeekDay As Object
 
@@ -182,8 +182,8 @@ ErrHand:
 
         vCPrinter = GetSetting("AP7", "KP", "CPrinter", "")
         If vCPrinter <> "" Then
-            If vB1.IsPrinterInstalled(vCPrinter) Then
-                vB1.vsp.Device = vCPrinter
+            If frm.IsPrinterInstalled(vCPrinter) Then
+                frm.vsp.Device = vCPrinter
             End If
         End If
         ' A printer typed on the screen overrides the saved setting. If it is not installed, the
@@ -192,8 +192,8 @@ ErrHand:
             vCPrinter = txtPrinter.Text
         End If
         If vCPrinter <> "" Then
-            If vB1.IsPrinterInstalled(vCPrinter) Then
-                vB1.vsp.Device = vCPrinter
+            If frm.IsPrinterInstalled(vCPrinter) Then
+                frm.vsp.Device = vCPrinter
             Else
                 ' Error, why ?
             End If
@@ -203,7 +203,7 @@ ErrHand:
         DisplblMsg(lblMsg, vStr, 0)
 
         Me.Enabled = False
-        vB1.ResetPage(5, "")
+        frm.ResetPage(5, "")
 
         ' One filter serves the total and all three breakdowns, so each percentage is measured
         ' against the same set of rows.
@@ -223,7 +223,7 @@ ErrHand:
             vTotAmt = ValFS(vRs("SumAmt") & "")
         End If
 
-        With vB1.vsp
+        With frm.vsp
             .TableSep = "#;"
             .MarginLeft = 200
             .StartDoc()
@@ -233,17 +233,17 @@ ErrHand:
             .FontBold = True
             vStr = _T("退菜統計表", "")
             .Paragraph = vStr
-            vB1.AddFGLine(vStr)
+            frm.AddFGLine(vStr)
             .CurrentY += 150
             .TextAlign = VSPrinter8Lib.TextAlignSettings.taLeftBottom
             .Paragraph = _T("店名", "") & ": " & gStoreID
-            vB1.AddFGLine(_T("店名", "") & ": " & gStoreID)
+            frm.AddFGLine(_T("店名", "") & ": " & gStoreID)
             .CurrentY += 50
             .FontSize = 10
             .FontBold = False
             vStr = _T("日期", "") & ": " & vDateB & "-" & vDateE
             .Paragraph = vStr
-            vB1.AddFGLine(vStr)
+            frm.AddFGLine(vStr)
 
             .CurrentY += 100
             ' Print by Date
@@ -253,10 +253,10 @@ ErrHand:
             vSQL &= " Order by OrderDate "
             vRs = goFC.Execute(vSQL, 0)
             If Not vRs.EOF Then
-                vB1Title = _T("日期#星期#金額#百分比", "")
-                vB1Width = "^1000#^700#>900#>800;"
-                .AddTable(vB1Width, "", vB1Title, "", "", True)
-                vB1.AddFGLine(vB1Title)
+                vTitle = _T("日期#星期#金額#百分比", "")
+                vWidth = "^1000#^700#>900#>800;"
+                .AddTable(vWidth, "", vTitle, "", "", True)
+                frm.AddFGLine(vTitle)
                 While Not vRs.EOF
                     vGroupKey = vRs("OrderDate") & ""
                     ' The weekday is taken from the raw OrderDate before it is reformatted as
@@ -277,8 +277,8 @@ ErrHand:
                     vStr &= vWeekDay & "#"
                     vStr &= vItemAmt & "#"
                     vStr &= vAmtPerc & "%;"
-                    .AddTable(vB1Width, vB1Title, vStr, "", "", True)
-                    vB1.AddFGLine(vStr)
+                    .AddTable(vWidth, vTitle, vStr, "", "", True)
+                    frm.AddFGLine(vStr)
 ContinueLine:
                     vRs.MoveNext()
                 End While
@@ -286,8 +286,8 @@ ContinueLine:
                 ' the rounded rows above may not add up to exactly 100.
                 vStr = _T("小計##", "") & vTotAmt & "#"
                 vStr &= "100%" & ";"
-                .AddTable(vB1Width, vB1Title, vStr, "", "", True)
-                vB1.AddFGLine(vStr)
+                .AddTable(vWidth, vTitle, vStr, "", "", True)
+                frm.AddFGLine(vStr)
             End If
 
             .CurrentY += 200
@@ -297,10 +297,10 @@ ContinueLine:
             vSQL &= " Order by OrderUserID "
             vRs = goFC.Execute(vSQL, 0)
             If Not vRs.EOF Then
-                vB1Title = _T("收款人員#金額#百分比", "")
-                vB1Width = "<1400#>900#>800;"
-                .AddTable(vB1Width, "", vB1Title, "", "", True)
-                vB1.AddFGLine(vB1Title)
+                vTitle = _T("收款人員#金額#百分比", "")
+                vWidth = "<1400#>900#>800;"
+                .AddTable(vWidth, "", vTitle, "", "", True)
+                frm.AddFGLine(vTitle)
                 While Not vRs.EOF
                     vGroupKey = vRs("OrderUserID") & ""
                     vItemAmt = ValFS(vRs("Amt") & "")
@@ -313,16 +313,16 @@ ContinueLine:
                     vStr = vGroupKey & "#"
                     vStr &= vItemAmt & "#"
                     vStr &= vAmtPerc & "%;"
-                    .AddTable(vB1Width, vB1Title, vStr, "", "", True)
-                    vB1.AddFGLine(vStr)
+                    .AddTable(vWidth, vTitle, vStr, "", "", True)
+                    frm.AddFGLine(vStr)
 ContinueLine02:
                     vRs.MoveNext()
                 End While
                 vStr = _T("小計#", "")
                 vStr = vStr & vTotAmt & "#"
                 vStr &= "100%" & ";"
-                .AddTable(vB1Width, vB1Title, vStr, "", "", True)
-                vB1.AddFGLine(vStr)
+                .AddTable(vWidth, vTitle, vStr, "", "", True)
+                frm.AddFGLine(vStr)
             End If
 
             .CurrentY += 200
@@ -333,10 +333,10 @@ ContinueLine02:
             vSQL &= " Order by Remark "
             vRs = goFC.Execute(vSQL, 0)
             If Not vRs.EOF Then
-                vB1Title = _T("退菜原因#金額#百分比", "")
-                vB1Width = "<1400#>900#>800;"
-                .AddTable(vB1Width, "", vB1Title, "", "", True)
-                vB1.AddFGLine(vB1Title)
+                vTitle = _T("退菜原因#金額#百分比", "")
+                vWidth = "<1400#>900#>800;"
+                .AddTable(vWidth, "", vTitle, "", "", True)
+                frm.AddFGLine(vTitle)
                 While Not vRs.EOF
                     vGroupKey = vRs("Remark") & ""
                     vItemAmt = ValFS(vRs("Amt") & "")
@@ -349,16 +349,16 @@ ContinueLine02:
                     vStr = vGroupKey & "#"
                     vStr &= vItemAmt & "#"
                     vStr &= vAmtPerc & "%;"
-                    .AddTable(vB1Width, vB1Title, vStr, "", "", True)
-                    vB1.AddFGLine(vStr)
+                    .AddTable(vWidth, vTitle, vStr, "", "", True)
+                    frm.AddFGLine(vStr)
 ContinueLine03:
                     vRs.MoveNext()
                 End While
                 vStr = _T("小計#", "")
                 vStr = vStr & vTotAmt & "#"
                 vStr &= "100%" & ";"
-                .AddTable(vB1Width, vB1Title, vStr, "", "", True)
-                vB1.AddFGLine(vStr)
+                .AddTable(vWidth, vTitle, vStr, "", "", True)
+                frm.AddFGLine(vStr)
             End If
 
             ' A blank paragraph separates the last table from the closing date line.
@@ -371,7 +371,7 @@ ContinueLine03:
         End With
 
         ' The preview is modal, so the completion message only appears after it closes.
-        vB1.ShowDialog()
+        frm.ShowDialog()
 
         vStr = _T("列印完成", "")
         DisplblMsg(lblMsg, vStr, 0)
