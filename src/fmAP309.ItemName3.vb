@@ -10,7 +10,7 @@ Partial Public Class fmAP309
 
         Dim vtitle
 
-        Dim rsA106 As FitsRS
+        Dim rs As FitsRS
         Dim rsMENUTYPE As FitsRS
 
         Dim i As Integer, j As Integer
@@ -22,13 +22,10 @@ Partial Public Class fmAP309
         Dim vTypeNo As Object
         Dim vCurrDate1 As Object
 
-        ' 20141010 預設值給String
-        Dim vsql_as As String = ""
-
         lblMsg.Text = ""
 
-        Dim vBQuotDate As Object = CVDate(txtDateB.Text)
-        Dim vEQuotDate As Object = CVDate(txtDateE.Text)
+        Dim vDateB As Object = CVDate(txtDateB.Text)
+        Dim vDateE As Object = CVDate(txtDateE.Text)
 
         Dim vLastDay As Integer
         Dim vTotColIdx As Integer
@@ -42,7 +39,7 @@ Partial Public Class fmAP309
         Dim vQty
 
 
-        If vEQuotDate < vBQuotDate Then
+        If vDateE < vDateB Then
             vReportStatus = _T("結束日期比開始日期大, 請檢查")
             DisplblMsg(lblMsg, vReportStatus)
             GoTo ExitHandler
@@ -50,7 +47,7 @@ Partial Public Class fmAP309
 
 
         '盤點起、迄日及期末盤點日
-        vLastDay = DateDiff("d", vBQuotDate, vEQuotDate)
+        vLastDay = DateDiff("d", vDateB, vDateE)
         ' DateDiff counts day boundaries, so adding 1 makes both ends count. The same start and
         ' end date gives 1 day, and the 1st to the 31st gives 31.
         vLastDay = vLastDay + 1
@@ -70,9 +67,9 @@ Partial Public Class fmAP309
         fglist.Rows = 1
         fglist(0, 0) = _T("項目名稱")
 
-        vCurrDate = vBQuotDate
+        vCurrDate = vDateB
         j = 1
-        Do While vCurrDate <= vEQuotDate
+        Do While vCurrDate <= vDateE
             fglist.Item(0, j) = DateAndTime.Day(vCurrDate)
             ' The header shows only the day of the month, so ColData keeps the full date. Each day
             ' query uses that date, which keeps periods that cross a month boundary correct.
@@ -103,15 +100,15 @@ Partial Public Class fmAP309
         vSQL = vSQL & " ORDER BY TypeNo , ItemNo"
 
 
-        rsA106 = goFC.Execute(vSQL)
+        rs = goFC.Execute(vSQL)
 
 
         ' -1 marks that no category has been read yet. A subtotal row is added only when TypeNo
         ' changes, so it always follows the items of the category it closes.
         vNo = -1
-        Do While Not rsA106.EOF
+        Do While Not rs.EOF
 
-            vTypeNo = ValFS(rsA106("TypeNo") & "")
+            vTypeNo = ValFS(rs("TypeNo") & "")
             If vNo = -1 Then vNo = vTypeNo
             If vNo <> vTypeNo Then
 
@@ -137,11 +134,11 @@ Partial Public Class fmAP309
 
             End If
 
-            vItemName = rsA106("ItemName") & ""
-            vPrice = ValFS(rsA106("Price1") & "")
+            vItemName = rs("ItemName") & ""
+            vPrice = ValFS(rs("Price1") & "")
             fglist.AddItem(vItemName)    'titlename
 
-            rsA106.MoveNext()
+            rs.MoveNext()
         Loop
 
         '最後一筆小計 2007/12/15 Begin
@@ -176,22 +173,22 @@ Partial Public Class fmAP309
             vSQL = ""
             vSQL = vSQL & " Select price1 from menuitem "
             vSQL = vSQL & " where itemname  = " & QuotStr(vItemName)
-            rsA106 = goFC.Execute(vSQL)
+            rs = goFC.Execute(vSQL)
             ' Price is read by item name alone. With duplicate names, it comes from whichever row
             ' the query returns first.
-            vPrice = rsA106("Price1") & ""
+            vPrice = rs("Price1") & ""
 
 
             vSQL = ""
             vSQL = vSQL & "Select sum(qty) as qty from orderi "
-            vSQL = vSQL & " where orderdate >= " & goFC.QuotDate(vBQuotDate)
-            vSQL = vSQL & " and orderdate <= " & goFC.QuotDate(vEQuotDate)
+            vSQL = vSQL & " where orderdate >= " & goFC.QuotDate(vDateB)
+            vSQL = vSQL & " and orderdate <= " & goFC.QuotDate(vDateE)
 
             vSQL = vSQL & " and itemname  = " & QuotStr(vItemName)
-            rsA106 = goFC.Execute(vSQL)
+            rs = goFC.Execute(vSQL)
             ' The quantity total comes from one query over the whole period, not from adding up
             ' the day columns.
-            vTotQty = rsA106("Qty") & ""
+            vTotQty = rs("Qty") & ""
 
             ' Cols - 4 equals the number of days, so only the day columns are visited.
             For j = 1 To fglist.Cols - 4   '期間
@@ -202,9 +199,9 @@ Partial Public Class fmAP309
                 vSQL = vSQL & " where orderdate = " & goFC.QuotDate(vCurrDate1)
 
                 vSQL = vSQL & " and itemname  = " & QuotStr(vItemName)
-                rsA106 = goFC.Execute(vSQL)
-                vAmt = ValFS(rsA106("SumAmt") & "")
-                vQty = ValFS(rsA106("SumQty") & "")
+                rs = goFC.Execute(vSQL)
+                vAmt = ValFS(rs("SumAmt") & "")
+                vQty = ValFS(rs("SumQty") & "")
 
                 ' The amount is the sum of the stored order amounts, not quantity times unit
                 ' price.
@@ -330,8 +327,6 @@ ErrHandler:
 
     Private Sub cmdClearFgMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles cmdClearFgMenuItem.Click
         On Error GoTo ErrHandler
-        Dim vAmtCol As String = ""
-        Dim vQtyCol As String = ""
         Dim vRow As Integer
         For vRow = 1 To fgMenuItem.Rows - 1
             fgMenuItem(vRow, 1) = ""
@@ -351,8 +346,6 @@ ErrHandler:
 
     Private Sub cmdDeleteFgMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles cmdDeleteFgMenuItem.Click
         On Error GoTo ErrHandler
-        Dim vAmtCol As String = ""
-        Dim vQtyCol As String = ""
         Dim vRow As Integer = fgMenuItem.Row
         ' Nothing is done when no valid row is selected or the selected entry is already empty.
         If vRow < 1 Or vRow >= fgMenuItem.Rows Then Exit Sub
@@ -378,7 +371,6 @@ ErrHandler:
 
     Private Sub cmdSelectItem_Click(sender As System.Object, e As System.EventArgs) Handles cmdSelectItem.Click
         On Error GoTo ErrHandler
-        Dim vAmtCol As String = ""
         Dim vItem As String = ""
         Dim i, j As Integer
         If fmMenuDisp.SelectItem() = False Then Exit Sub
