@@ -13,7 +13,7 @@ Partial Public Class fmAP309
         On Error GoTo ErrHand
         Dim rs, rs2 As FitsRS
         Dim vMsg As String
-        Dim vHead, vItem, s, vTmp, vPrinter As Object
+        Dim vFmt, vHeader, s, vTmp, vPrinter As Object
         Dim vItemCode, vItemName As Object
         Dim vTotQty, vTotAmt, vSumQty, vSumAmt As Object
         Dim vDateB, vDateE, vCodeB, vCodeE As Object
@@ -24,43 +24,43 @@ Partial Public Class fmAP309
 
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 
-        Dim f As New frmVSPBlank                                '預覽報表
-        f.ResetPage(10, "")
+        Dim frm As New frmVSPBlank                                '預覽報表
+        frm.ResetPage(10, "")
 
         vPrinter = GetSetting("AP7", "KP", "CPrinter")
         ' A missing printer only shows a warning; the report is still built and previewed on the
         ' current device.
-        If Not f.IsPrinterInstalled(CStr(vPrinter)) Then
+        If Not frm.IsPrinterInstalled(CStr(vPrinter)) Then
             vMsg = bmBase._T("帳單印表機未安裝:", "") & vPrinter
             MsgBox(vMsg, MsgBoxStyle.Information)
         Else
-            f.vsp.Device = CStr(vPrinter)
+            frm.vsp.Device = CStr(vPrinter)
         End If
 
-        With f.vsp
+        With frm.vsp
             .FontName = bmBase._T("細明體", "")
             .TableSep = "#;"
             ' Paper narrower than 8000 gets a left margin; wider paper is laid out in two columns.
             If .PaperWidth < 8000 Then .MarginLeft = 300 Else .Columns = 2        '窄紙單聯改為中間不空白
             .StartDoc()
             s = _T("代碼期間統計表", "") & FormatFS(vDateB, "YYYYMMDD") & "-" & FormatFS(vDateE, "YYYYMMDD")
-            f.fvHeader = CStr(s)
+            frm.fvHeader = CStr(s)
 
             '=== Print Title and Header ===
             .FontSize = 16 : .FontBold = True : .TextAlign = VSPrinter8Lib.TextAlignSettings.taCenterBottom
             s = bmBase._T("   代碼期間統計表", "")
-            .Paragraph = CStr(s) : f.AddFGLine(s)
+            .Paragraph = CStr(s) : frm.AddFGLine(s)
             .FontSize = 11
             .CurrentY += 200 '跳行
             s = _T("期間: ", "") & vDateB & "-" & vDateE
-            .Paragraph = CStr(s) : f.AddFGLine(s)
+            .Paragraph = CStr(s) : frm.AddFGLine(s)
             .CurrentY += 50 '跳行
             s = _T("代碼: ", "") & vCodeB & "-" & vCodeE
-            .Paragraph = CStr(s) : f.AddFGLine(s)
+            .Paragraph = CStr(s) : frm.AddFGLine(s)
             If txtItemCodeTblType.Text <> "" Then
                 .CurrentY += 50 '跳行
                 s = _T("類別: ", "") & txtItemCodeTblType.Text
-                .Paragraph = CStr(s) : f.AddFGLine(s)
+                .Paragraph = CStr(s) : frm.AddFGLine(s)
             End If
 
 
@@ -71,9 +71,9 @@ Partial Public Class fmAP309
             .SpaceBefore = 70 '前距
             ' The first column is left-aligned and the two numeric columns right-aligned, with
             ' widths 2100, 650 and 800.
-            vHead = "<2100#>650#>800;"
-            vItem = _T("品項#數量#金額;", "")
-            .AddTable(CStr(vHead), "", CStr(vItem)) : f.AddFGLine(vItem)
+            vFmt = "<2100#>650#>800;"
+            vHeader = _T("品項#數量#金額;", "")
+            .AddTable(CStr(vFmt), "", CStr(vHeader)) : frm.AddFGLine(vHeader)
             vTotQty = 0
             vTotAmt = 0
             vTmp = "          Where OrderDate >= " & FitsDB.goFC.QuotDate(vDateB)
@@ -132,8 +132,8 @@ Partial Public Class fmAP309
                     s = s & vSumQty & "#"
                     ' "#" separates columns and ";" ends the row, matching TableSep.
                     s = s & FormatFS(vSumAmt, gAmtFmt) & ";"
-                    .AddTable(CStr(vHead), CStr(vItem), CStr(s), "", "", True)
-                    f.AddFGLine(s)
+                    .AddTable(CStr(vFmt), CStr(vHeader), CStr(s), "", "", True)
+                    frm.AddFGLine(s)
                     rs2.MoveNext()
                 End If
 skip:
@@ -145,16 +145,16 @@ skip:
             .FontBold = False
             .CurrentY += 200 '跳行
             s = _T("合計總數量: ", "") & vTotQty
-            .Paragraph = CStr(s) : f.AddFGLine(s)
+            .Paragraph = CStr(s) : frm.AddFGLine(s)
             s = _T("合計總金額: ", "") & FormatFS(vTotAmt, gAmtFmt)
-            .Paragraph = CStr(s) : f.AddFGLine(s)
+            .Paragraph = CStr(s) : frm.AddFGLine(s)
             .CurrentY += 50 '跳行
             .EndDoc()
         End With
 
         ' The wait cursor is reset before the modal preview opens.
         Me.Cursor = System.Windows.Forms.Cursors.Default
-        f.ShowDialog() '預覽報表
+        frm.ShowDialog() '預覽報表
 
 ErrExit:
         On Error Resume Next

@@ -20,30 +20,30 @@ Partial Class fmAP309
         Dim Sumqty, SumAmt, Sumqty2, SumAmt2 As Decimal
         Dim dateB, dateE, Printer, ItemName, Data, dateData, d, LastDate
         Dim I As Integer
-        Dim fp As frmVSPBlank
+        Dim frm As frmVSPBlank
         dateB = bmBase.CVDate(txtDateB.Text)
         dateE = bmBase.CVDate(txtDateE.Text)
 
-        fp = New frmVSPBlank
-        fp.ResetPage(10, "")
+        frm = New frmVSPBlank
+        frm.ResetPage(10, "")
 
         ' The saved printer is the default. A name typed in txtPrinter replaces it only when that
         ' printer is installed. Otherwise the saved name stays, even if it is not installed.
         Printer = GetSetting("AP7", "KP", "CPrinter", "")
-        If Not fp.IsPrinterInstalled(Printer) Then
+        If Not frm.IsPrinterInstalled(Printer) Then
             cPreStr = _T("帳單印表機未安裝", "") & ":" & Printer
             MsgBox(cPreStr, MsgBoxStyle.Information)
         End If
         If txtPrinter.Text <> "" Then
-            If fp.IsPrinterInstalled(txtPrinter.Text) Then
+            If frm.IsPrinterInstalled(txtPrinter.Text) Then
                 Printer = txtPrinter.Text
             End If
         End If
-        fp.vsp.Device = Printer
+        frm.vsp.Device = Printer
 
         Me.Cursor = Cursors.WaitCursor
 
-        With fp.vsp
+        With frm.vsp
             .FontName = "Tahoma"
             ' "#" separates cells and ";" ends a row in the Headers, Columns and Data strings
             ' below.
@@ -58,7 +58,7 @@ Partial Class fmAP309
 
             Data = _T("單品日統計表", "") & bmBase.FormatFS(dateB, bmBase.gCalendar) & "-" & bmBase.FormatFS(dateE, bmBase.gCalendar)
 
-            fp.fvHeader = Data
+            frm.fvHeader = Data
 
             .FontSize = 10
             .LineSpacing = 120
@@ -79,11 +79,11 @@ Partial Class fmAP309
                 .FontBold = True '粗體列印
                 Data = _T("期間", "") & ": " & bmBase.FormatFS(dateB, bmBase.gCalendar) & "-" & bmBase.FormatFS(dateE, bmBase.gCalendar)
                 .Paragraph = Data
-                fp.AddFGLine(Data)
+                frm.AddFGLine(Data)
                 .CurrentY = .CurrentY + 100
                 Data = _T("單品統計", "") & ": " & ItemName
                 .Paragraph = Data
-                fp.AddFGLine(Data)
+                frm.AddFGLine(Data)
                 .CurrentY = .CurrentY + 50
                 ' The grand totals restart for each item, so the closing lines show that item's
                 ' totals only.
@@ -96,7 +96,7 @@ Partial Class fmAP309
                 Columns = "^1500#>700#>1200;"
 
                 .AddTable(Columns, "", Headers, "", Color.Yellow, True)
-                fp.AddFGLine(Headers)
+                frm.AddFGLine(Headers)
 
                 Dim ttlItemQtyT1 As Decimal = 0
                 Dim ttlItemQtyT2 As Decimal = 0
@@ -181,7 +181,7 @@ Partial Class fmAP309
                     SumAmt2 = SumAmt2 + SumAmt
 
                     .AddTable(Columns, Headers, Data, "", "", True)
-                    fp.AddFGLine(Data)
+                    frm.AddFGLine(Data)
 
                     ttlDay = ttlDay + 1
 
@@ -191,15 +191,15 @@ Partial Class fmAP309
                 .FontBold = True '合数栏粗體列印
                 Data = _T("合計總數量", "") & ": " & CStr(Sumqty2)
                 .Paragraph = Data
-                fp.AddFGLine(Data)
+                frm.AddFGLine(Data)
                 Data = _T("合計總金額", "") & ": " & bmBase.FormatFS(SumAmt2, bmBase.gAmtFmt)
                 .Paragraph = Data
-                fp.AddFGLine(Data)
+                frm.AddFGLine(Data)
 
                 .FontBold = False
 
                 .Paragraph = ""
-                fp.AddFGLine("")
+                frm.AddFGLine("")
                 ' In two-column layout each item starts in the next column.
                 If .Columns = 2 Then .NewColumn()
 
@@ -208,7 +208,7 @@ Partial Class fmAP309
         End With
 
         Me.Cursor = Cursors.Default
-        fp.ShowDialog()
+        frm.ShowDialog()
 
 ' The normal path also passes through here, so the cursor is always reset.
 ErrExit:

@@ -7,7 +7,7 @@ Partial Public Class fmAP309
     Private Sub cmdPrintItemMonth_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrintItemMonth.Click
         On Error GoTo ErrHandle
         Dim vbMsg As String = ""
-        Dim fP As frmPrint
+        Dim frm As frmPrint
         Dim adoT As FitsRS
         Dim i As Integer
         Dim iCol As Integer
@@ -98,13 +98,13 @@ Partial Public Class fmAP309
             Next i
             fg4.Item(fg4.Rows - 1, iCol) = iTQty
         Next iCol
-        fP = New frmPrint
-        fP.ResetPage(fg4.Cols)
-        fP.vsp.TableSep = "#;"
-        fP.fvHeader = _T("單品月統計表", "")
-        fP.AddFGLine(fP.fvHeader)
-        fP.fvProgID = App.EXEName
-        With fP.vsp
+        frm = New frmPrint
+        frm.ResetPage(fg4.Cols)
+        frm.vsp.TableSep = "#;"
+        frm.fvHeader = _T("單品月統計表", "")
+        frm.AddFGLine(frm.fvHeader)
+        frm.fvProgID = App.EXEName
+        With frm.vsp
             ' More than 15 day columns switches the page to landscape.
             If iCntDays > 15 Then .Orientation = OrientationSettings.orLandscape Else .Orientation = OrientationSettings.orPortrait
             .StartDoc()
@@ -113,7 +113,7 @@ Partial Public Class fmAP309
             .FontSize = 12
             Value = _T("統計期間", "") & ": " & bmBase.FormatFS(BDate, bmBase.gCalendar) & _T(" 至 ", "") & bmBase.FormatFS(EDate, bmBase.gCalendar)
             .Paragraph = Value
-            fP.AddFGLine(Value)
+            frm.AddFGLine(Value)
             .CurrentY = .CurrentY + 200
             ' One 420-wide centred column is added per day, so the table format matches the fg4
             ' columns.
@@ -129,7 +129,7 @@ Partial Public Class fmAP309
             .FontSize = 8
             .TextAlign = TextAlignSettings.taRightBottom
             .AddTable(vColFmt, "", vPrtTitle, "", Color.Yellow, True)
-            fP.AddFGLine(vPrtTitle)
+            frm.AddFGLine(vPrtTitle)
             '列印表頭
             For i = 1 To fg4.Rows - 1
                 Value = ""
@@ -142,12 +142,12 @@ Partial Public Class fmAP309
                 Next iCol
                 Value = Value & ";"
                 .AddTable(vColFmt, vPrtTitle, Value, Color.Yellow, "", True)
-                fP.AddFGLine(Value)
+                frm.AddFGLine(Value)
             Next i
             .EndDoc()
         End With
         '列印統計表
-        fP.ShowDialog()
+        frm.ShowDialog()
         lblMsg.Text = ""
 ExitSub:
         ' Errors are ignored from here on, so re-enabling the form cannot raise the handler again.
