@@ -8,12 +8,12 @@ Partial Public Class fmAP309
     Private Sub cmdDiscountCheck_Click(eventSender As System.Object, eventArgs As System.EventArgs) Handles cmdDiscountCheck.Click
         On Error GoTo PROC_ERR
 
-        Dim vBTime, vETime As Object
+        Dim vDateB, vDateE As Object
         Dim vItemType As Object
         Dim vKey As Object
         Dim rs, rs1 As FitsRS
 
-        vBTime = txtDateB.Text : vETime = txtDateE.Text
+        vDateB = txtDateB.Text : vDateE = txtDateE.Text
 
         Dim frmP As New frmVSPBlank
         With frmP
@@ -50,7 +50,7 @@ Partial Public Class fmAP309
                 frmP.AddFGLine(vRep_ID)
 
                 .FontSize = 11
-                vRep_ID = _T("營業期間: ", "") & vBTime & _T(" 至 ", "") & vETime
+                vRep_ID = _T("營業期間: ", "") & vDateB & _T(" 至 ", "") & vDateE
                 .Paragraph = vRep_ID
                 frmP.AddFGLine(vRep_ID)
 
@@ -70,8 +70,8 @@ Partial Public Class fmAP309
                 ' Both date bounds are inclusive. Only bills with a non-zero discount are listed.
                 vSQL = "  Select * From OCHECK "
 
-                vSQL = vSQL & " Where CheckDate >= " & FitsDB.goFC.QuotDate(vBTime)
-                vSQL = vSQL & "   AND CheckDate <= " & FitsDB.goFC.QuotDate(vETime)
+                vSQL = vSQL & " Where CheckDate >= " & FitsDB.goFC.QuotDate(vDateB)
+                vSQL = vSQL & "   AND CheckDate <= " & FitsDB.goFC.QuotDate(vDateE)
                 vSQL = vSQL & "   AND discount <> 0 "
                 vSQL = vSQL & " ORDER BY CheckNo "
                 rs = FitsDB.goFC.Execute(vSQL, 0)
@@ -202,10 +202,10 @@ PROC_ERR:
         Dim k1 As Object
         Dim vItem, vDate As Object
         Dim vMsg As String
-        Dim vBTime, vETime As Object
+        Dim vDateB, vDateE As Object
         Dim rs As FitsRS
 
-        vBTime = txtDateB.Text : vETime = txtDateE.Text
+        vDateB = txtDateB.Text : vDateE = txtDateE.Text
         
 
         ' Row 0 is the header, so a count of 1 or less means there are no items to report.
@@ -235,9 +235,9 @@ PROC_ERR:
                 .CurrentY = .CurrentY + 200
                 .TextAlign = VSPrinter8Lib.TextAlignSettings.taJustBottom
 
-                .Paragraph = _T("統計期間: ", "") & vBTime & _T(" 至 ", "") & vETime
+                .Paragraph = _T("統計期間: ", "") & vDateB & _T(" 至 ", "") & vDateE
 
-                frmP.AddFGLine(_T("統計期間: ", "") & vBTime & _T(" 至 ", "") & vETime)
+                frmP.AddFGLine(_T("統計期間: ", "") & vDateB & _T(" 至 ", "") & vDateE)
                 For k1 = 1 To fgSItem.Rows - 1
                     ' With the checkbox ticked only the highlighted rows print. Otherwise every
                     ' row prints.
@@ -259,8 +259,8 @@ PROC_ERR:
                     vSQL = vSQL & "   , Sum(i.Amt) as SumAmt"
                     vSQL = vSQL & " From ORDERI i"
                     vSQL = vSQL & " Where i.ItemName = " & QuotStr(vItem, False)
-                    vSQL = vSQL & "   AND OrderDate >= " & FitsDB.goFC.QuotDate(vBTime)
-                    vSQL = vSQL & "   AND OrderDate <= " & FitsDB.goFC.QuotDate(vETime)
+                    vSQL = vSQL & "   AND OrderDate >= " & FitsDB.goFC.QuotDate(vDateB)
+                    vSQL = vSQL & "   AND OrderDate <= " & FitsDB.goFC.QuotDate(vDateE)
                     ' Grouping gives one row per item per order day, and both date bounds are
                     ' inclusive.
                     vSQL = vSQL & " GROUP By i.ItemName, i.OrderDate "
