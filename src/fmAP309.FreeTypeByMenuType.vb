@@ -212,7 +212,7 @@ ExitSub:
         Exit Sub
 ErrHandler:
         ErrorProc("cmdFreeTypeByMenuType_Click")
-        GoTo ExitSub
+        Resume ExitSub
         Resume Next
     End Sub
 

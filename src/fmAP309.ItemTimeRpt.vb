@@ -148,7 +148,7 @@ NextStep:
         On Error Resume Next : frm.Dispose() : Exit Sub
 ErrorHandler:
         ErrorProc("cmdItemTimeRpt_Click")
-        GoTo NextStep : Resume Next
+        Resume NextStep : Resume Next
     End Sub
 
 End Class

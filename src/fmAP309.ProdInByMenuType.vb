@@ -219,7 +219,7 @@ Exit_Renamed:
 
 Err_Renamed:
         ErrorProc("cmdProdInByMenuType_Click")
-        GoTo Exit_Renamed
+        Resume Exit_Renamed
         Resume Next
     End Sub
 

@@ -97,8 +97,9 @@ Public Class ProdTests
     Public Sub ProdIOlistWithATextNotADateShowsTheError()
         ResetDb()
         Dim f = StartWindow("abc", "2024/03/31")
-        Dim shown = Click(f.cmdProdIOlist)
+        For Each b In {f.cmdProdIOlist, f.cmdProdInByMenuType, f.cmdFreeTypeByMenuType, f.cmdItemTimeRpt}
+            Assert.StartsWith(b.Name & "_Click:", Assert.Single(Click(b)).Rows(0))
+        Next
         OnUI(Sub() f.Close())
-        Assert.StartsWith("cmdProdIOlist_Click:", Assert.Single(shown).Rows(0))
     End Sub
 End Class
